@@ -1,0 +1,57 @@
+Imports Excel = Microsoft.Office.Interop.Excel
+
+Public Class SetLinksClass
+
+
+    Sub SetCompLinks()
+        Dim exlAppSetLinks As Excel.Application = Globals.ThisAddIn.Application
+        Dim exlActWBKSetLinks As Excel.Workbook = exlAppSetLinks.ActiveWorkbook
+        Dim ExlCompare As Excel.Worksheet = CType(exlActWBKSetLinks.Sheets("Compare"), Excel.Worksheet)
+
+        Dim shp As Excel.Shape
+        Dim shps As Excel.Shapes
+        Dim L As Single
+        Dim T As Single
+        Dim W As Single
+        Dim H As Single
+        Dim i As Integer
+
+        'get some size information
+        W = ExlCompare.Range("B1").Width()
+        H = ExlCompare.Range("B1").Height()
+
+        'cell to use Left and Top info
+        i = 9  'Dur more than 100d
+        ' Position comes from B9 but size from B1, so the icon fits B9 only while both rows share
+        ' a height.
+        L = ExlCompare.Range("B" & i).Left
+        T = ExlCompare.Range("B" & i).Top
+
+        'Add Picture
+        shp = ExlCompare.Shapes.AddPicture(CStr(My.Resources.ResourceManager.GetObject("link_go")), Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoFalse, L, T, W, H)
+
+        'shape collection
+        shps = ExlCompare.Shapes
+
+        'run thru the shapes
+        For Each shp In ExlCompare.Shapes
+            'make sure it is a picture, then do it 
+            If InStr(shp.Name, "Picture") Then
+                Select Case shp.Name
+                    ' The action is bound by the name Excel assigned, not to the shape added
+                    ' above; renaming or adding pictures changes which one receives it.
+                    Case "Picture 7"
+                        shp.OnAction = "CompLnkClass.Comp_DurMore100d()"
+                End Select
+            End If
+        Next
+
+        'clean up
+        shps = Nothing
+        shp = Nothing
+        ExlCompare = Nothing
+        exlActWBKSetLinks = Nothing
+        exlAppSetLinks = Nothing
+    End Sub
+
+End Class

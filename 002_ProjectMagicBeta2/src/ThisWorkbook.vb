@@ -1,0 +1,66 @@
+Partial Public Class ThisWorkbook
+
+    Private Sub ThisWorkbook_Startup() Handles Me.Startup
+    End Sub
+
+    Private Sub ThisWorkbook_Shutdown() Handles Me.Shutdown
+
+    End Sub
+
+    ''' <summary>
+    ''' Refreshes drop-downs for 100 rows of the active sheet.
+    ''' </summary>
+    Sub showDropDowns(Optional ByVal delta As String = "all")
+
+        Dim master_cell As String = "$D$15"
+        Dim master_sheet As String = "IF UOM"
+        Dim IF_column As String
+        ' Holds the exact Match row of the sheet name in column A of IF UOM; no match raises an
+        ' error.
+        Dim IF_rowIndex As String
+        Dim west_row As String
+        Dim west_column As Integer
+        Dim west_location As String
+
+        'find the IF_UOM column in the current selected activeWindow
+        west_row = Me.Application.ActiveSheet.Range(master_cell).Value
+        ' The UOM column number comes from the cell just left of the master cell, C15.
+        west_column = CInt(Me.Application.ActiveSheet.Range(master_cell).Offset(0, -1).Value)
+        IF_column = Me.Application.Columns(west_column).Address(False, False)
+
+        'find IF_UOM row
+        IF_rowIndex = Me.Application.WorksheetFunction.Match(Me.Application.ActiveSheet.Name, Me.Application.Worksheets(master_sheet).Range("A:A"), 0)
+
+        'to work with the activesheet
+        With Me.Application.ActiveSheet
+
+            Dim cellContent As String
+            cellContent = ""
+
+            'match the IF UOM header to the list of COA items by row
+            For iteration As Integer = 0 To 99
+
+                ' Rows start at the matched row, so a match at row 5 covers rows 5 to 104.
+                west_location = IF_column & CStr(CInt(IF_rowIndex) + iteration)
+
+                'Match the cell headers to the items in the COA list
+                cellContent = Me.Application.ActiveSheet.Range(west_location).Offset(0, -1).Value
+
+                'For If UOM combobox
+                Dim comboList As String _
+                    = getComboList(cellContent, Me.Application.Range(west_location))
+
+                ' Any other delta still builds each list but leaves the cells unchanged.
+                If delta = "all" Then
+
+                    'For UOM combo
+                    deleteComboList(west_location, 0)
+                    insertComboList(west_location, comboList)
+                End If
+            Next
+
+        End With
+
+    End Sub
+
+End Class
