@@ -334,7 +334,7 @@ Public Class GetCompDataClass
                     Else
                         Hr1 = 8
                     End If
-                    Dim d1 As Long = Day(StatusDt)
+                    Dim d1 As Long = DateAndTime.Day(StatusDt)
                     Dim m1 As Long = Month(StatusDt)
                     Dim y1 As Long = Year(StatusDt)
 

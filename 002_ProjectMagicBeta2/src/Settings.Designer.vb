@@ -1,3 +1,5 @@
+Namespace My
+
 <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Editors.SettingsDesigner.SettingsSingleFileGenerator", "12.0.0.0"), _
  Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
 Partial Friend NotInheritable Class MySettings
@@ -747,6 +749,8 @@ Partial Friend NotInheritable Class MySettings
     End Property
 End Class
 
+End Namespace
+
 Namespace My
     
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
@@ -754,9 +758,9 @@ Namespace My
     Friend Module MySettingsProperty
         
         <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
-        Friend ReadOnly Property Settings() As Global.Project_Magic_Beta_2.MySettings
+        Friend ReadOnly Property Settings() As Global.Project_Magic_Beta_2.My.MySettings
             Get
-                Return Global.Project_Magic_Beta_2.MySettings.Default
+                Return Global.Project_Magic_Beta_2.My.MySettings.Default
             End Get
         End Property
     End Module

@@ -1,16 +1,8 @@
 <System.Diagnostics.DebuggerNonUserCodeAttribute()> _
 <System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Tools.Office.ProgrammingModel.dll", "12.0.0.0")> _
-Friend NotInheritable Class ThisRibbonCollection
+Partial Friend NotInheritable Class ThisRibbonCollection
 
     Inherits Microsoft.Office.Tools.Ribbon.RibbonCollectionBase
-
-    <System.Diagnostics.DebuggerNonUserCodeAttribute()> _
-    Friend ReadOnly Property PMRibbon() As PMRibbon
-        Get
-            ' Gives typed access to the PMRibbon instance held by this collection.
-            Return Me.GetRibbon(Of PMRibbon)()
-        End Get
-    End Property
 
     ''' <summary>
     ''' The ribbon factory is passed straight to the base collection.

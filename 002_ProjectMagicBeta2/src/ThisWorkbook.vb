@@ -26,7 +26,7 @@ Partial Public Class ThisWorkbook
         west_row = Me.Application.ActiveSheet.Range(master_cell).Value
         ' The UOM column number comes from the cell just left of the master cell, C15.
         west_column = CInt(Me.Application.ActiveSheet.Range(master_cell).Offset(0, -1).Value)
-        IF_column = Me.Application.Columns(west_column).Address(False, False)
+        IF_column = Split(Me.Application.Columns(west_column).Address(False, False), ":")(0)
 
         'find IF_UOM row
         IF_rowIndex = Me.Application.WorksheetFunction.Match(Me.Application.ActiveSheet.Name, Me.Application.Worksheets(master_sheet).Range("A:A"), 0)
@@ -61,6 +61,45 @@ Partial Public Class ThisWorkbook
 
         End With
 
+    End Sub
+
+    ''' <summary>
+    ''' Returns the comma-separated entries listed for the item on the "IF UOM" sheet: the item in
+    ''' column B, its entries from column C on. "" when the item has none.
+    ''' </summary>
+    Function getComboList(ByVal item As String, ByVal cell As Microsoft.Office.Interop.Excel.Range) As String
+        Dim uomSheet As Microsoft.Office.Interop.Excel.Worksheet = Me.Application.Worksheets("IF UOM")
+        Dim lastRow As Integer = uomSheet.Range("B" & uomSheet.Rows.Count).End(Microsoft.Office.Interop.Excel.XlDirection.xlUp).Row
+        Dim entries As New List(Of String)
+
+        If item = "" Then Return ""
+        For uomRow As Integer = 1 To lastRow
+            If CStr(uomSheet.Range("B" & uomRow).Value) = item Then
+                Dim uomCol As Integer = 3
+                Do While CStr(uomSheet.Cells(uomRow, uomCol).Value) <> ""
+                    entries.Add(CStr(uomSheet.Cells(uomRow, uomCol).Value))
+                    uomCol = uomCol + 1
+                Loop
+                Exit For
+            End If
+        Next
+        Return String.Join(",", entries)
+    End Function
+
+    ''' <summary>
+    ''' Removes the in-cell drop-down from the cell at the address on the active sheet.
+    ''' </summary>
+    Sub deleteComboList(ByVal address As String, ByVal index As Integer)
+        Me.Application.ActiveSheet.Range(address).Validation.Delete()
+    End Sub
+
+    ''' <summary>
+    ''' Puts an in-cell drop-down with the comma-separated entries on the cell at the address.
+    ''' </summary>
+    Sub insertComboList(ByVal address As String, ByVal list As String)
+        If list = "" Then Exit Sub
+        Me.Application.ActiveSheet.Range(address).Validation.Add(Type:=Microsoft.Office.Interop.Excel.XlDVType.xlValidateList, _
+                AlertStyle:=Microsoft.Office.Interop.Excel.XlDVAlertStyle.xlValidAlertStop, Formula1:=list)
     End Sub
 
 End Class
