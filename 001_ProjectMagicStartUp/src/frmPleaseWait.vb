@@ -171,7 +171,7 @@ Public Class frmPleaseWait
     End Sub
     Private Sub ActButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         'This Should Show the Activation Dialog from TurboActivate
-        Dim path As New Uri(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().CodeBase))
+        Dim path As New Uri(System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location))
 
         Dim taExe As String
 

@@ -66,7 +66,7 @@ Public Class PMRibbon
     End Sub
 
     Public Sub InitializePM()
-        Dim strStartupPath As String = New System.Uri(Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.CodeBase)).LocalPath
+        Dim strStartupPath As String = New System.Uri(Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)).LocalPath
         Dim TA_Path As String = strStartupPath & "\TurboActivate.exe"
         Dim TA_Path_dll As String = strStartupPath & "\TurboActivate.dll"
         Dim TA_Path_dat As String = strStartupPath & "\TurboActivate.dat"
@@ -1331,7 +1331,7 @@ Public Class PMRibbon
                 End If
             End If
         Else
-            Dim strStartupPath As New System.Uri(Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.CodeBase))
+            Dim strStartupPath As New System.Uri(Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location))
             Dim strFilePath As String = strStartupPath.LocalPath
             Dim TA_Path As String = strFilePath & "\TurboActivate.exe"
 

@@ -62,7 +62,16 @@ Namespace Global.Microsoft.Office.Core
                     ' The add-in's assembly, as loaded already in this process or from its registered path.
                     Dim asmName = AssemblyName.GetAssemblyName(AssemblyPath).Name
                     Dim asm = AppDomain.CurrentDomain.GetAssemblies().FirstOrDefault(Function(a) a.GetName().Name = asmName)
-                    If asm Is Nothing Then asm = Assembly.LoadFrom(AssemblyPath)
+                    If asm Is Nothing Then
+                        ' As Office does, the add-in's own folder serves the assemblies it depends on.
+                        Dim folder = Path.GetDirectoryName(AssemblyPath)
+                        AddHandler AppDomain.CurrentDomain.AssemblyResolve,
+                            Function(sender, e)
+                                Dim candidate = Path.Combine(folder, New AssemblyName(e.Name).Name & ".dll")
+                                Return If(File.Exists(candidate), Assembly.LoadFrom(candidate), Nothing)
+                            End Function
+                        asm = Assembly.LoadFrom(AssemblyPath)
+                    End If
                     Dim t = asm.GetTypes().First(Function(x) GetType(Tools.AddInBase).IsAssignableFrom(x) AndAlso Not x.IsAbstract)
                     _Object = CType(Activator.CreateInstance(t, True), Tools.AddInBase)
                     _Object.Start(app)

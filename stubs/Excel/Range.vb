@@ -546,6 +546,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
         End Function
     End Class
 
+    ''' <summary>List validations (in-cell drop-downs), kept per cell of the sheet.</summary>
     Public Class Validation
         Private ReadOnly rng As Range
 
@@ -553,31 +554,35 @@ Namespace Global.Microsoft.Office.Interop.Excel
             rng = r
         End Sub
 
-        Private ReadOnly Property XLR As IXLRange
-            Get
-                Return rng.Worksheet.XL.Range(rng.Row, rng.Column, rng.LastRow, rng.LastColumn)
-            End Get
-        End Property
+        Private Iterator Function Keys() As IEnumerable(Of String)
+            For r = rng.Row To Math.Min(rng.LastRow, rng.Row + 10000)
+                For c = rng.Column To Math.Min(rng.LastColumn, rng.Column + 1000)
+                    Yield r & "," & c
+                Next
+            Next
+        End Function
 
         Public Sub Delete()
-            rng.Worksheet.XL.DataValidations.Delete(XLR)
+            For Each k In Keys()
+                rng.Worksheet.ValidationLists.Remove(k)
+            Next
         End Sub
 
-        ''' <summary>A list validation from the comma-separated Formula1, with its in-cell drop-down.</summary>
+        ''' <summary>A list validation from the comma-separated Formula1; a cell that has one already refuses another.</summary>
         Public Sub Add(Type As XlDVType, Optional AlertStyle As Object = Nothing, Optional [Operator] As Object = Nothing, Optional Formula1 As Object = Nothing, Optional Formula2 As Object = Nothing)
-            Dim dv = XLR.CreateDataValidation()
-            dv.List("""" & CStr(Formula1) & """", True)
-            dv.ErrorStyle = XLErrorStyle.Stop
+            For Each k In Keys()
+                If rng.Worksheet.ValidationLists.ContainsKey(k) Then Throw New COMException("Application-defined or object-defined error")
+                rng.Worksheet.ValidationLists(k) = CStr(Formula1)
+            Next
         End Sub
 
         Public ReadOnly Property Formula1 As String
             Get
-                Dim dv = rng.Worksheet.XL.Cell(rng.Row, rng.Column).GetDataValidation()
-                Return If(dv Is Nothing, Nothing, dv.Value.Trim(""""c))
+                Dim list As String = Nothing
+                rng.Worksheet.ValidationLists.TryGetValue(rng.Row & "," & rng.Column, list)
+                Return list
             End Get
         End Property
-
-        Public Property InCellDropdown As Boolean = True
     End Class
 
     Public Class Comment

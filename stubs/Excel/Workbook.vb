@@ -118,6 +118,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
         Public ReadOnly Property Shapes As Shapes
         Public Property EnableSelection As XlEnableSelection = XlEnableSelection.xlNoRestrictions
         Public Property EnableAutoFilter As Boolean
+        Friend ReadOnly ValidationLists As New Dictionary(Of String, String)
         Public ReadOnly Property ProtectContents As Boolean
         Public ReadOnly Property UserInterfaceOnly As Boolean
 

@@ -1,0 +1,16 @@
+''' <summary>A1: the ribbon's Load through the real start, against the carried workbook.</summary>
+Public Class AddInLoadTests
+    Public Sub LoadInitializesSetupListsTogglesAndTrialGroup()
+        Dim app = StartExcel()
+        Dim setup = app.ActiveWorkbook.Sheets("Setup")
+        Check.Equal("WBS", setup.Range("U11").Value, "U11")
+        Check.IsTrue(setup.Range("U11").Validation.Formula1.StartsWith("WBS, Text 1"), "U11 list")
+        Check.Equal("Choose One", setup.Range("U12").Value, "U12")
+        Check.Equal("Unique ID", setup.Range("U13").Value, "U13")
+        Check.IsTrue(Ribbon().AnalyzeToggle.Checked AndAlso Not Ribbon().CompareToggle.Checked, "Single mode toggles")
+        Check.IsTrue(Ribbon().TrialTextGroup.Visible, "trial group shown")
+        Check.Equal("Trial Ends in 0 days", Ribbon().TimeLeftText.Label, "time left")
+        Check.Equal("Extend Trial", Ribbon().ExtendTrialButton.Label, "trial button")
+        Check.Equal(1, Cell(app, "Controls", "B4"), "Controls_Runtime")
+    End Sub
+End Class
