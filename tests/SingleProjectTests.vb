@@ -44,6 +44,48 @@ Public Class SingleProjectTests
         Check.IsTrue(Dialogs.Shown(0).Contains("Data Load Complete, Download Time ="), "pop-up with the run time")
     End Sub
 
+    Public Sub AnalyzeWritesTheCountsToDiagnostics()
+        Dim app = StartExcel()
+        GetData(app)
+        app.ActiveWorkbook.Sheets("Setup").Range("U12").Value = "Flag 1"
+        Ribbon().oSingleCBForm.SetupForm_Sliders.PerformClick()
+        Ribbon().RunAnalysisButton.PerformClick()
+        Dim diag = app.ActiveWorkbook.Sheets("Diagnostics")
+        Check.Equal(1, diag.Range("Diag_TSLessPctRDurAns").Value, "TS below 25% of remaining duration")
+        Check.Equal(1, diag.Range("Diag_SplitTaskCount").Value, "split tasks")
+        Check.Equal("Yes", diag.Range("Diag_DissTUResult").Value, "dissimilar time units")
+        Check.Equal(1, diag.Range("F81").Value, "out of sequence, not started")
+        Check.IsTrue(IsNumeric(diag.Range("Diag_RunTime").Value), "run time")
+        Check.Equal(diag.Range("H29").Value, diag.Range("C29").Comment.Text(), "comment from column H")
+        Check.Equal("Diagnostics", app.ActiveSheet.Name, "Diagnostics shown")
+        Check.IsTrue(Ribbon().SaveResults.Enabled AndAlso Ribbon().DiagToggle.Checked, "results state")
+    End Sub
+
+    Public Sub SetupOptFormButtonsTickWhatTheySay()
+        Dim app = StartExcel()
+        Dim form = Ribbon().oSingleCBForm
+        Ribbon().CompOptionsTog.PerformClick()
+        Check.IsTrue(form.Visible, "the Test Options toggle shows the form")
+        form.SetupForm_SelectAll.PerformClick()
+        Dim ticked = Function(list As CheckedListBox) Enumerable.Range(0, list.Items.Count).Count(Function(i) list.GetItemChecked(i))
+        Check.Equal(form.Setup_DCMAList.Items.Count, ticked(form.Setup_DCMAList), "Select All ticks every test")
+        form.SetupForm_StdSet.PerformClick()
+        Check.IsTrue(form.Setup_SlackList.GetItemChecked(1) AndAlso Not form.Setup_SlackList.GetItemChecked(0) AndAlso ticked(form.Setup_DCMAList) = 1, "Std Set")
+        form.SetupForm_Sliders.PerformClick()
+        Check.IsTrue(form.Setup_SlackList.GetItemChecked(6) AndAlso ticked(form.Setup_DCMAList) = 0, "Sliders")
+        form.SetupForm_Cancel.PerformClick()
+        Check.IsTrue(Not form.Visible AndAlso Not Ribbon().CompOptionsTog.Checked, "Cancel hides the form")
+    End Sub
+
+    Public Sub OkWithNoTestTickedSaysSoAndRunsNothing()
+        Dim app = StartExcel()
+        GetData(app)
+        Dialogs.Answer("OK")
+        Ribbon().oSingleCBForm.SetupForm_OkButton.PerformClick()
+        Check.IsTrue(Dialogs.Shown(1).Contains("Select at least one test"), "message")
+        Check.Equal(Nothing, Cell(app, "Diagnostics", "Diag_RunTime"), "no analysis run")
+    End Sub
+
     Public Sub GetDataWithNoFileSelectedSaysSoAndLoadsNothing()
         Dim app = StartExcel()
         Dialogs.Answer("OK")
