@@ -86,6 +86,108 @@ Public Class SingleProjectTests
         Check.Equal(Nothing, Cell(app, "Diagnostics", "Diag_RunTime"), "no analysis run")
     End Sub
 
+    Public Sub SelectFileRecordsTheChosenFile()
+        Dim app = StartExcel()
+        Dim file = Sample("Schedule_v1.mpp")
+        Dialogs.Handle(Sub(f)
+                           Dialogs.AllControls(f).OfType(Of ComboBox)().First(Function(c) c.Visible AndAlso c.Enabled AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                           Dialogs.Click(f, "Open")
+                       End Sub)
+        Dialogs.Answer("No")
+        Ribbon().SelectProj1Button.PerformClick()
+        Dim setup = app.ActiveWorkbook.Sheets("Setup")
+        Check.Equal("Schedule_v1.mpp", setup.Range("B6").Value, "file name on Setup")
+        Check.Equal(IO.File.GetLastWriteTime(file).Date, CDate(setup.Range("R6").Value).Date, "its date")
+        Check.Equal(file, Cell(app, "Controls", "Proj1_FilePath"), "its path on Controls")
+        Check.IsTrue(Ribbon().GetDataButton.Enabled, "Get Data enabled")
+        Check.IsTrue(Dialogs.Shown(1).Contains("download project data now"), "offers to get the data")
+    End Sub
+
+    Public Sub ClearDataEmptiesTheSheetsAndResetsTheRibbon()
+        Dim app = StartExcel()
+        GetData(app)
+        Ribbon().GetDataButton.PerformClick()
+        Check.Equal(Nothing, Cell(app, "proj1_data", "C4"), "proj1_data emptied")
+        Check.Equal(Nothing, Cell(app, "Calendar", "A2"), "Calendar emptied")
+        Check.Equal(Nothing, Cell(app, "Setup", "B6"), "file name cleared")
+        Check.Equal("Get Data", Ribbon().GetDataButton.Label, "button label")
+        Check.IsTrue(Not Ribbon().GetDataButton.Enabled AndAlso Ribbon().SelectProj1Button.Enabled AndAlso Not Ribbon().RunAnalysisButton.Enabled, "ribbon reset")
+    End Sub
+
+    Public Sub RunTimeToggleSwitchesItsCellsAndLabel()
+        Dim app = StartExcel()
+        Ribbon().DLTimeToggle.PerformClick()
+        Check.Equal(2, Cell(app, "Controls", "Controls_Runtime"), "Controls_Runtime off")
+        Check.Equal("No", Cell(app, "Setup", "Setup_TUCheck"), "Setup_TUCheck")
+        Check.Equal("Run Time Calc Off", Ribbon().DLTimeToggle.Label, "label")
+        Ribbon().DLTimeToggle.PerformClick()
+        Check.Equal(1, Cell(app, "Controls", "Controls_Runtime"), "Controls_Runtime on")
+    End Sub
+
+    Public Sub RiskPlusAndExternalsTogglesWithoutResultsJustSwitch()
+        Dim app = StartExcel()
+        Ribbon().RiskPlusTog.PerformClick()
+        Check.Equal("Yes", Cell(app, "Setup", "U16"), "Risk+ on Setup")
+        Check.Equal(1, Cell(app, "Controls", "Controls_RiskPlusCheck"), "Risk+ on Controls")
+        Check.Equal("Risk+ On", Ribbon().RiskPlusTog.Label, "Risk+ label")
+        Ribbon().ExternalsTog.PerformClick()
+        Check.Equal("Yes", Cell(app, "Setup", "U17"), "Externals on Setup")
+        Check.Equal(2, Cell(app, "Controls", "Controls_IgnoreExtTest"), "Externals on Controls")
+        Check.Equal("Externals On", Ribbon().ExternalsTog.Label, "Externals label")
+    End Sub
+
+    ''' <summary>With results on Diagnostics the toggles ask whether to re-run; each answer does what the code says.</summary>
+    Public Sub TogglesOnDiagnosticsAskToReRun()
+        Dim app = StartExcel()
+        GetData(app)
+        Ribbon().oSingleCBForm.SetupForm_Sliders.PerformClick()
+        Ribbon().RunAnalysisButton.PerformClick()
+        Dim diag = app.ActiveWorkbook.Sheets("Diagnostics")
+        diag.Range("Diag_RunTime").Value = "old"
+        Dialogs.Answer("Yes")
+        Ribbon().RiskPlusTog.PerformClick()
+        Check.IsTrue(IsNumeric(diag.Range("Diag_RunTime").Value), "Yes re-runs the analysis")
+        Check.Equal(1, Cell(app, "Controls", "Controls_RiskPlusCheck"), "and switches Risk+ on")
+        Dialogs.Answer("Cancel")
+        Ribbon().ExternalsTog.PerformClick()
+        Check.IsTrue(Not Ribbon().ExternalsTog.Checked, "Cancel puts Externals back")
+        Check.Equal(1, Cell(app, "Controls", "Controls_IgnoreExtTest"), "and its cell")
+        Dialogs.Answer("No")
+        Ribbon().ExternalsTog.PerformClick()
+        Check.Equal("Setup", app.ActiveSheet.Name, "No goes back to Setup")
+        Check.IsTrue(Ribbon().ExternalsTog.Checked AndAlso Not Ribbon().SaveResults.Enabled, "with Externals on and results not saveable")
+    End Sub
+
+    Public Sub CommentsToggleRemovesAndReinsertsComments()
+        Dim app = StartExcel()
+        Dim diag = app.ActiveWorkbook.Sheets("Diagnostics")
+        Ribbon().CommentsToggle.PerformClick()
+        Check.Equal("Comments Off", Ribbon().CommentsToggle.Label, "label off")
+        Check.IsTrue(diag.Range("C83").Comment Is Nothing, "comment removed")
+        Ribbon().CommentsToggle.PerformClick()
+        Check.Equal(diag.Range("H83").Value, diag.Range("C83").Comment.Text(), "comment from column H")
+        Check.IsTrue(app.ActiveWorkbook.Sheets("Setup").Range("Setup_Comm1Cell").Comment IsNot Nothing, "Setup instructions comment")
+    End Sub
+
+    Public Sub AlertsCheckBoxSetsShowWarnings()
+        Dim app = StartExcel()
+        Ribbon().AlertCheckBox.PerformClick()
+        Check.Equal(False, Cell(app, "Controls", "Controls_ShowWarnings"), "alerts off")
+        Ribbon().AlertCheckBox.PerformClick()
+        Check.Equal(True, Cell(app, "Controls", "Controls_ShowWarnings"), "alerts on")
+    End Sub
+
+    Public Sub NavigationTogglesSelectTheirSheets()
+        Dim app = StartExcel()
+        Ribbon().DiagToggle.PerformClick()
+        Check.Equal("Diagnostics", app.ActiveSheet.Name, "Single Project")
+        Ribbon().CompResultsTog.PerformClick()
+        Check.Equal("Compare", app.ActiveSheet.Name, "Comparison")
+        Ribbon().SetupToggle.PerformClick()
+        Check.Equal("Setup", app.ActiveSheet.Name, "Setup Page")
+        Check.IsTrue(Ribbon().SetupToggle.Checked AndAlso Not Ribbon().CompResultsTog.Checked, "toggles follow")
+    End Sub
+
     Public Sub GetDataWithNoFileSelectedSaysSoAndLoadsNothing()
         Dim app = StartExcel()
         Dialogs.Answer("OK")
