@@ -277,8 +277,8 @@ Public Class GetCompDataClass
 
                 Try
                     For RowCounterL = 1 To RowA
-                        ColL = (xlWsCal.Range("C" & tasksE).Row -
-                                              xlWsCal.Range("B" & tasksE).Row) + 1
+                        ColL = DateDiff(DateInterval.Day, CDate(xlWsCal.Range("B" & tasksE).Text),
+                                              CDate(xlWsCal.Range("C" & tasksE).Text)) + 1
 
                         If ColL > 1 Then
                             For rowCheckI = 1 To ColL
@@ -1044,7 +1044,7 @@ skip1Dur1:
                 Dim ScheduledWork As String
                 For Each Rowwork2 In currentapp.Tasks
                     ' Zero-duration tasks are left out, so milestones add no rows to Rsrcs.
-                    If Not Rowwork2 Is Nothing And Rowwork2.Duration > 0 Then
+                    If Not Rowwork2 Is Nothing AndAlso Rowwork2.Duration > 0 Then
                         If p = 1 Then
                             For Each RsrcCounter2 In Rowwork2.Assignments
                                 ScheduledWork = RsrcCounter2.ResourceName
@@ -1164,19 +1164,6 @@ skip1Dur1:
             xlWsP2data.Range("DR5:DR" & ResColLast2).Value2 = xlWsP2data.Range("DU5:DU" & ResColLast2).Value2
         Catch ex As Exception
             MsgBox("There was an error caused by the data importation process, while fixing the Time Unit column." & vbCrLf & "Some calculations may not be possible as a result." & vbCrLf & "Please send a screenshot of the error message below to support@helpdesk.example" & vbCrLf & vbCrLf & "Error Message: " & ex.Message, vbMsgBoxSetForeground)
-        End Try
-
-        ResColLast2 = xlWsP2data.Range("B" & xlWsP2data.Rows.Count).End(Microsoft.Office.Interop.Excel.XlDirection.xlUp).Row
-
-        Try
-            xlWsP2data.Range("DU5").Formula = "=IFERROR(IF(LEN(DR5)<2,""d"",RIGHT(DR5,1)),""d"")"
-            xlWsP2data.Range("DU5").AutoFill(xlWsP2data.Range("DU5:DU" & ResColLast2),
-            Excel.XlAutoFillType.xlFillDefault)
-            xlWsP2data.Range("DU5:DU" & ResColLast2).Calculate()
-            xlWsP2data.Range("DR5:DR" & ResColLast2).Value2 = xlWsP2data.Range("DU5:DU" & ResColLast2).Value2
-
-        Catch ex As Exception
-            MsgBox("There was an error caused by the data importation process while fixing the Time Unit column." & vbCrLf & "Some calculations may not be possible as a result." & vbCrLf & "Please send a screenshot of the error message below to support@helpdesk.example" & vbCrLf & vbCrLf & "Error Message: " & ex.Message, vbMsgBoxSetForeground)
         End Try
 
         Try

@@ -606,9 +606,8 @@ Public Class RunAnalysisClass
             Dim xlSheet_pDiag As Excel.Worksheet = xlwb.Sheets("Diagnostics")
             Dim xlSheet_Compare As Excel.Worksheet = xlwb.Sheets("Compare")
             Dim xlSheet_p1Data As Excel.Worksheet = xlwb.Sheets("proj1_data")
-            ' Both sheet variables refer to proj1_data. This routine and OutofSequence both write
-            ' into DS:DT of that sheet, so whichever runs last decides what those columns hold.
-            Dim xlSheet_p2Data As Excel.Worksheet = xlwb.Sheets("proj1_data")
+            ' Project 2's rows are compared with project 1's by Unique ID, in DS:DT of proj2_data.
+            Dim xlSheet_p2Data As Excel.Worksheet = xlwb.Sheets("proj2_data")
             Dim xlSheet_Controls As Excel.Worksheet = xlwb.Sheets("Controls")
             Dim xlSheet_Resource As Excel.Worksheet = xlwb.Sheets("Rsrcs")
             xlapp.ScreenUpdating = False

@@ -44,33 +44,48 @@ Namespace Global.Microsoft.Office.Interop.Excel
         End Sub
     End Class
 
+    ''' <summary>The sparkline groups of the sheet that lie in a range.</summary>
     Public Class SparklineGroups
-        Private ReadOnly list As New List(Of SparklineGroup)
+        Private ReadOnly rng As Range
+
+        Friend Sub New(r As Range)
+            rng = r
+        End Sub
+
+        Private ReadOnly Property InRange As List(Of SparklineGroup)
+            Get
+                Return rng.Worksheet.Sparklines.Where(Function(g) g.Row >= rng.Row AndAlso g.Row <= rng.LastRow AndAlso g.Column >= rng.Column AndAlso g.Column <= rng.LastColumn).ToList()
+            End Get
+        End Property
 
         Public Function Add(Type As XlSparkType, SourceData As String) As SparklineGroup
-            Dim g As New SparklineGroup With {.SourceData = SourceData}
-            list.Add(g)
+            Dim g As New SparklineGroup With {.SourceData = SourceData, .Row = rng.Row, .Column = rng.Column}
+            rng.Worksheet.Sparklines.Add(g)
             Return g
         End Function
 
         Default Public ReadOnly Property Item(index As Integer) As SparklineGroup
             Get
-                Return list(index - 1)
+                Return InRange(index - 1)
             End Get
         End Property
 
         Public ReadOnly Property Count As Integer
             Get
-                Return list.Count
+                Return InRange.Count
             End Get
         End Property
 
         Public Sub Clear()
-            list.Clear()
+            For Each g In InRange
+                rng.Worksheet.Sparklines.Remove(g)
+            Next
         End Sub
     End Class
 
     Public Class SparklineGroup
+        Friend Row As Integer
+        Friend Column As Integer
         Public Property SourceData As String
         Public ReadOnly Property SeriesColor As New FormatColor
         Public ReadOnly Property Points As New SparkPoints

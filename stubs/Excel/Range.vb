@@ -522,7 +522,11 @@ Namespace Global.Microsoft.Office.Interop.Excel
         Public ReadOnly Property Interior As New FormatColor
         Public ReadOnly Property Font As New FontFormat
         Public ReadOnly Property FormatConditions As New FormatConditions
-        Public ReadOnly Property SparklineGroups As New SparklineGroups
+        Public ReadOnly Property SparklineGroups As SparklineGroups
+            Get
+                Return New SparklineGroups(Me)
+            End Get
+        End Property
         Private ReadOnly borderSet As New Dictionary(Of XlBordersIndex, Border)
 
         Public ReadOnly Property Borders(index As XlBordersIndex) As Border

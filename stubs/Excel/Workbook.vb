@@ -119,6 +119,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
         Public Property EnableSelection As XlEnableSelection = XlEnableSelection.xlNoRestrictions
         Public Property EnableAutoFilter As Boolean
         Friend ReadOnly ValidationLists As New Dictionary(Of String, String)
+        Friend ReadOnly Sparklines As New List(Of SparklineGroup)
         Public ReadOnly Property ProtectContents As Boolean
         Public ReadOnly Property UserInterfaceOnly As Boolean
 
