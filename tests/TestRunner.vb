@@ -82,7 +82,9 @@ Module Dialogs
         Dim text = modal.Text & ": " & String.Join(" ", AllControls(modal).Where(Function(c) TypeOf c IsNot Button).Select(Function(c) c.Text).Concat(fields.Select(Function(x) CStr(x.GetValue(modal)))))
         If answers.Count > 0 Then
             Shown.Add(text)
-            answers.Dequeue()(modal)
+            ' Run after this tick, so a dialog the answer opens is answered in turn.
+            Dim answer = answers.Dequeue()
+            modal.BeginInvoke(Sub() answer(modal))
         Else
             ' A dialog the test did not expect: noted (the test fails) and closed, so nothing hangs.
             waited += 1

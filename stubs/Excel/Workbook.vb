@@ -18,7 +18,10 @@ Namespace Global.Microsoft.Office.Interop.Excel
         Friend Sub New(app As Application, path As String)
             Application = app
             FullName = IO.Path.GetFullPath(path)
-            XL = New XLWorkbook(path)
+            ' Read from a stream, so a workbook written to a temp file (any extension) opens too.
+            Using stream = IO.File.OpenRead(path)
+                XL = New XLWorkbook(stream)
+            End Using
             Sheets = New Sheets(Me)
             Names = New Names(Me)
             Dim first = XL.Worksheets.FirstOrDefault(Function(w) w.TabActive)
