@@ -32,7 +32,7 @@ Public Class PMRegForm
         My.Settings.ActivateOK = Nothing
         ' Saving makes the cleared values persist beyond this session.
         My.Settings.Save()
-        ActiveForm.Close()
+        Me.Close()
     End Sub
 
     ''' <summary>
@@ -53,7 +53,7 @@ Public Class PMRegForm
 
     Private Sub ActivateButton_Click(sender As Object, e As EventArgs) Handles ActivateButton.Click
         ' Hides rather than closes, so the form instance stays alive.
-        ActiveForm.Hide()
+        Me.Hide()
         My.Settings.RegFormWorked = True
     End Sub
 End Class

@@ -27,8 +27,10 @@ Public Class SetLinksClass
         L = ExlCompare.Range("B" & i).Left
         T = ExlCompare.Range("B" & i).Top
 
-        'Add Picture
-        shp = ExlCompare.Shapes.AddPicture(CStr(My.Resources.ResourceManager.GetObject("link_go")), Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoFalse, L, T, W, H)
+        'Add Picture, from the link_go image saved to a file
+        Dim picFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "link_go.png")
+        My.Resources.link_go.Save(picFile)
+        shp = ExlCompare.Shapes.AddPicture(picFile, Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoFalse, L, T, W, H)
 
         'shape collection
         shps = ExlCompare.Shapes

@@ -623,6 +623,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
         ''' <summary>Adds a picture named as Excel names them ("Picture n", counted per workbook).</summary>
         Public Function AddPicture(Filename As String, LinkToFile As Office.Core.MsoTriState, SaveWithDocument As Office.Core.MsoTriState,
                                    Left As Single, Top As Single, Optional Width As Single = -1, Optional Height As Single = -1) As Shape
+            If Not IO.File.Exists(Filename) Then Throw New COMException("Unable to get the Insert property of the Pictures class")
             sheet.Parent.PictureCount += 1
             Dim s As New Shape("Picture " & sheet.Parent.PictureCount) With {.Left = Left, .Top = Top, .Width = Width, .Height = Height}
             list.Add(s)
