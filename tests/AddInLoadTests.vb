@@ -14,3 +14,23 @@ Public Class AddInLoadTests
         Check.Equal(1, Cell(app, "Controls", "B4"), "Controls_Runtime")
     End Sub
 End Class
+
+''' <summary>The Excel window the add-in start shows: its ribbon tab is clickable and shows the controls' state.</summary>
+Public Class ExcelWindowTests
+    Public Sub RibbonButtonsInTheWindowRunTheHandlersAndShowTheirState()
+        Dim app = StartExcel()
+        app.Visible = True
+        Dim window = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.GetType().Name = "ExcelWindow")
+        Dim button = Function(name As String) Dialogs.AllControls(window).OfType(Of Button)().Single(Function(b) b.Name = name)
+        Dim tabs = Dialogs.AllControls(window).OfType(Of TabControl)().Single()
+        tabs.SelectedIndex = tabs.TabPages.IndexOfKey("Diagnostics")
+        Check.Equal("Diagnostics", app.ActiveSheet.Name, "a sheet tab chosen in the window")
+        button("SetupToggle").PerformClick()
+        Check.Equal("Setup", tabs.SelectedTab.Text, "Setup Page brings the Setup tab back")
+        button("CommentsToggle").PerformClick()
+        Check.Equal("Comments Off [ ]", button("CommentsToggle").Text, "toggle shows its label and state")
+        button("AlertCheckBox").PerformClick()
+        Check.Equal("Alerts [ ]", button("AlertCheckBox").Text, "check box shows its state")
+        app.Quit()
+    End Sub
+End Class
