@@ -55,8 +55,8 @@ Namespace Global.Microsoft.Office.Interop.Excel
                     For Each ribbonTab In ribbon.Tabs
                         ribbonPanel.Controls.Add(New Label With {.Text = ribbonTab.Label, .AutoSize = True, .Font = New Drawing.Font(Font, Drawing.FontStyle.Bold)})
                         For Each group In ribbonTab.Groups.Where(Function(g) g.Visible)
-                            Dim box As New GroupBox With {.Text = group.Label, .AutoSize = True}
-                            Dim flow As New FlowLayoutPanel With {.AutoSize = True, .FlowDirection = FlowDirection.TopDown, .Dock = DockStyle.Fill}
+                            Dim box As New GroupBox With {.Text = group.Label, .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink}
+                            Dim flow As New FlowLayoutPanel With {.AutoSize = True, .FlowDirection = FlowDirection.TopDown, .WrapContents = False, .Location = New Drawing.Point(3, 16)}
                             For Each item In Flatten(group.Items).Where(Function(c) c.Visible)
                                 flow.Controls.Add(MakeControl(item))
                             Next
