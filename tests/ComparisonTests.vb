@@ -95,6 +95,16 @@ Public Class ComparisonTests
         Check.Equal(1, Cell(app, "Compare", "Compare_ChangedSuccs"), "changed successors")
     End Sub
 
+    Public Sub ClearDataInComparisonEmptiesBothProjects()
+        Dim app = StartExcel()
+        GetBothProjects(app)
+        Ribbon().GetDataButton.PerformClick()
+        Check.Equal(Nothing, Cell(app, "proj2_data", "C4"), "proj2_data emptied")
+        Check.Equal(Nothing, Cell(app, "Rsrcs", "B2"), "Rsrcs emptied")
+        Check.Equal(Nothing, Cell(app, "Setup", "B7"), "second file name cleared")
+        Check.IsTrue(Ribbon().GetDataButton.Label = "Get Data" AndAlso Not AddInSettings.Settings.p2DataLoaded, "ribbon and flags reset")
+    End Sub
+
     Public Sub SelectKeyTogglesTheKeySet()
         Dim app = StartExcel()
         Ribbon().CompareToggle.PerformClick()
