@@ -289,37 +289,46 @@ Namespace Global.Microsoft.Office.Interop.MSProject
         End Sub
     End Class
 
-    Public Class Tasks
+    ''' <summary>A read-only collection as Project's object model gives it: Count, 1-based items, For Each.</summary>
+    Public Class ProjectCollection(Of T)
         Implements IEnumerable
-        Private ReadOnly list As List(Of Task)
+        Friend ReadOnly List As List(Of T)
 
-        Friend Sub New(list As List(Of Task))
-            Me.list = list
+        Friend Sub New(list As List(Of T))
+            Me.List = list
         End Sub
 
         Public ReadOnly Property Count As Integer
             Get
-                Return list.Count
+                Return List.Count
             End Get
         End Property
 
-        Default Public ReadOnly Property Item(index As Object) As Task
+        Default Public ReadOnly Property Item(index As Object) As T
             Get
-                Return list(CInt(index) - 1)
-            End Get
-        End Property
-
-        Public ReadOnly Property UniqueID(id As Object) As Task
-            Get
-                Dim t = list.FirstOrDefault(Function(x) x IsNot Nothing AndAlso CLng(x.UniqueID) = CLng(id))
-                If t Is Nothing Then Throw New COMException("The argument value is not valid.")
-                Return t
+                Return List(CInt(index) - 1)
             End Get
         End Property
 
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return list.GetEnumerator()
+            Return List.GetEnumerator()
         End Function
+    End Class
+
+    Public Class Tasks
+        Inherits ProjectCollection(Of Task)
+
+        Friend Sub New(list As List(Of Task))
+            MyBase.New(list)
+        End Sub
+
+        Public ReadOnly Property UniqueID(id As Object) As Task
+            Get
+                Dim t = List.FirstOrDefault(Function(x) x IsNot Nothing AndAlso CLng(x.UniqueID) = CLng(id))
+                If t Is Nothing Then Throw New COMException("The argument value is not valid.")
+                Return t
+            End Get
+        End Property
     End Class
 
     Partial Public Class Task
@@ -400,22 +409,11 @@ Namespace Global.Microsoft.Office.Interop.MSProject
     End Class
 
     Public Class Assignments
-        Implements IEnumerable
-        Private ReadOnly list As List(Of Assignment)
+        Inherits ProjectCollection(Of Assignment)
 
         Friend Sub New(list As List(Of Assignment))
-            Me.list = list
+            MyBase.New(list)
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return list.Count
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return list.GetEnumerator()
-        End Function
     End Class
 
     Public Class Assignment
@@ -439,29 +437,11 @@ Namespace Global.Microsoft.Office.Interop.MSProject
     End Class
 
     Public Class BaseCalendars
-        Implements IEnumerable
-        Private ReadOnly list As List(Of Calendar)
+        Inherits ProjectCollection(Of Calendar)
 
         Friend Sub New(list As List(Of Calendar))
-            Me.list = list
+            MyBase.New(list)
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return list.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(index As Object) As Calendar
-            Get
-                If TypeOf index Is String Then Return list.First(Function(c) c.Name = CStr(index))
-                Return list(CInt(index) - 1)
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return list.GetEnumerator()
-        End Function
     End Class
 
     Public Class Calendar
@@ -475,22 +455,11 @@ Namespace Global.Microsoft.Office.Interop.MSProject
     End Class
 
     Public Class Exceptions
-        Implements IEnumerable
-        Private ReadOnly list As List(Of Exception)
+        Inherits ProjectCollection(Of Exception)
 
         Friend Sub New(list As List(Of Exception))
-            Me.list = list
+            MyBase.New(list)
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return list.Count
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return list.GetEnumerator()
-        End Function
     End Class
 
     ''' <summary>A calendar exception (a holiday): its name, first and last day.</summary>
