@@ -78,6 +78,7 @@ Namespace Global.Microsoft.Office.Core
                     app.Changed()
                 ElseIf Not value AndAlso _Object IsNot Nothing Then
                     _Object.Finish()
+                    app.AddIns.Remove(_Object)
                     _Object = Nothing
                     app.Changed()
                 End If

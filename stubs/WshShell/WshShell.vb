@@ -6,11 +6,7 @@ Namespace Global.IWshRuntimeLibrary
 
     <ProgId("WScript.Shell")>
     Public Class WshShell
-        ''' <summary>Texts of the pop-ups shown, in order.</summary>
-        Public Shared ReadOnly Property Shown As New List(Of String)
-
         Public Function Popup(Text As String, Optional SecondsToWait As Object = Nothing, Optional Title As Object = Nothing, Optional Type As Object = Nothing) As Integer
-            Shown.Add(Text)
             Dim result = -1
             Dim f As New Form With {.Text = CStr(Title), .Width = 360, .Height = 130, .TopMost = True, .StartPosition = FormStartPosition.CenterScreen}
             f.Controls.Add(New Label With {.Text = Text, .Dock = DockStyle.Fill})
