@@ -178,13 +178,6 @@ Namespace Global.Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        Default Public ReadOnly Property Item(index As Object) As Workbook
-            Get
-                If TypeOf index Is String Then Return list.First(Function(w) w.Name = CStr(index))
-                Return list(CInt(index) - 1)
-            End Get
-        End Property
-
         Public Function GetEnumerator() As IEnumerator(Of Workbook) Implements IEnumerable(Of Workbook).GetEnumerator
             Return list.GetEnumerator()
         End Function
@@ -197,7 +190,6 @@ Namespace Global.Microsoft.Office.Interop.Excel
     Public Class Window
         Public Property Caption As String = ""
         Public Property ScrollRow As Integer = 1
-        Public Property DisplayGridlines As Boolean = True
     End Class
 
     ''' <summary>The worksheet functions the add-in calls, worked out on the given values.</summary>
@@ -230,16 +222,6 @@ Namespace Global.Microsoft.Office.Interop.Excel
 
         Public Function CountIf(rng As Range, criteria As Object) As Double
             Return rng.CellsAll().Count(Function(c) Range.Matches(Range.ToObject(c, False), criteria))
-        End Function
-
-        Public Function Max(ParamArray args() As Object) As Double
-            Dim nums = Values(args).Where(Function(v) IsNumeric(v) AndAlso Not TypeOf v Is String).Select(Function(v) CDbl(v)).ToList()
-            Return If(nums.Count = 0, 0, nums.Max())
-        End Function
-
-        Public Function Min(ParamArray args() As Object) As Double
-            Dim nums = Values(args).Where(Function(v) IsNumeric(v) AndAlso Not TypeOf v Is String).Select(Function(v) CDbl(v)).ToList()
-            Return If(nums.Count = 0, 0, nums.Min())
         End Function
 
         ''' <summary>Exact match (type 0) only: the 1-based position in the range, or an error.</summary>

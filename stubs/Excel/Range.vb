@@ -109,21 +109,9 @@ Namespace Global.Microsoft.Office.Interop.Excel
             Return New Range(Worksheet, Row + CInt(RowOffset), Column + CInt(ColumnOffset), LastRow + CInt(RowOffset), LastColumn + CInt(ColumnOffset))
         End Function
 
-        Public Function Resize(Optional RowSize As Object = Nothing, Optional ColumnSize As Object = Nothing) As Range
-            Dim rs = If(RowSize Is Nothing, LastRow - Row + 1, CInt(RowSize))
-            Dim cs = If(ColumnSize Is Nothing, LastColumn - Column + 1, CInt(ColumnSize))
-            Return New Range(Worksheet, Row, Column, Row + rs - 1, Column + cs - 1)
-        End Function
-
         Public ReadOnly Property EntireRow As Range
             Get
                 Return New Range(Worksheet, Row, 1, LastRow, MaxColumns)
-            End Get
-        End Property
-
-        Public ReadOnly Property EntireColumn As Range
-            Get
-                Return New Range(Worksheet, 1, Column, MaxRows, LastColumn)
             End Get
         End Property
 
@@ -451,10 +439,6 @@ Namespace Global.Microsoft.Office.Interop.Excel
             End Set
         End Property
 
-        Public Sub Merge(Optional Across As Object = Nothing)
-            XLRange.Merge()
-        End Sub
-
         Public ReadOnly Property MergeArea As Range
             Get
                 Dim m = Worksheet.XL.MergedRanges.FirstOrDefault(Function(x) x.Contains(Worksheet.XL.Cell(Row, Column)))
@@ -516,11 +500,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
         End Property
 
         ' Display-only members: they keep their values.
-        Public Property NumberFormat As Object
         Public Property HorizontalAlignment As Object
-        Public Property Locked As Object
-        Public ReadOnly Property Interior As New FormatColor
-        Public ReadOnly Property Font As New FontFormat
         Public ReadOnly Property FormatConditions As New FormatConditions
         Public ReadOnly Property SparklineGroups As SparklineGroups
             Get
@@ -684,19 +664,10 @@ Namespace Global.Microsoft.Office.Interop.Excel
         Public Property Color As Object
         Public Property ThemeColor As Object
         Public Property TintAndShade As Object
-        Public Property ColorIndex As Object
-    End Class
-
-    Public Class FontFormat
-        Public Property Bold As Object
-        Public Property Color As Object
-        Public Property Size As Object
     End Class
 
     Public Class Border
         Public Property LineStyle As Object
         Public Property ThemeColor As Object
-        Public Property Weight As Object
-        Public Property Color As Object
     End Class
 End Namespace

@@ -104,12 +104,6 @@ Namespace Global.Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return wb.XL.Worksheets.Count
-            End Get
-        End Property
-
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return wb.XL.Worksheets.Select(Function(w) wb.Wrap(w)).ToList().GetEnumerator()
         End Function
@@ -216,14 +210,6 @@ Namespace Global.Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        Public ReadOnly Property UsedRange As Range
-            Get
-                Dim u = XL.RangeUsed()
-                If u Is Nothing Then Return New Range(Me, 1, 1, 1, 1)
-                Return New Range(Me, 1, 1, u.LastRow().RowNumber(), u.LastColumn().ColumnNumber())
-            End Get
-        End Property
-
         Public Sub Protect(Optional Password As Object = Nothing, Optional DrawingObjects As Object = Nothing, Optional Contents As Object = Nothing,
                            Optional Scenarios As Object = Nothing, Optional UserInterfaceOnly As Object = Nothing, Optional AllowFormattingCells As Object = Nothing,
                            Optional AllowFormattingColumns As Object = Nothing, Optional AllowFormattingRows As Object = Nothing, Optional AllowFiltering As Object = Nothing)
@@ -259,7 +245,6 @@ Namespace Global.Microsoft.Office.Interop.Excel
 
     ''' <summary>Workbook names, kept as ClosedXML defined names.</summary>
     Public Class Names
-        Implements IEnumerable
         Private ReadOnly wb As Workbook
 
         Friend Sub New(wb As Workbook)
@@ -274,12 +259,6 @@ Namespace Global.Microsoft.Office.Interop.Excel
             Return Nothing
         End Function
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return wb.XL.DefinedNames.Count()
-            End Get
-        End Property
-
         ''' <summary>The range a workbook or sheet name stands for, or Nothing.</summary>
         Friend Function Find(name As String) As Range
             Dim dn As IXLDefinedName = Nothing
@@ -292,10 +271,6 @@ Namespace Global.Microsoft.Office.Interop.Excel
             Dim r = dn.Ranges.FirstOrDefault()
             If r Is Nothing Then Return Nothing
             Return New Range(wb.Wrap(r.Worksheet), r.FirstRow().RowNumber(), r.FirstColumn().ColumnNumber(), r.LastRow().RowNumber(), r.LastColumn().ColumnNumber())
-        End Function
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return wb.XL.DefinedNames.Select(Function(d) d.Name).ToList().GetEnumerator()
         End Function
     End Class
 End Namespace
