@@ -32,5 +32,6 @@ Public Class ExcelWindowTests
         button("AlertCheckBox").PerformClick()
         Check.Equal("Alerts [ ]", button("AlertCheckBox").Text, "check box shows its state")
         app.Quit()
+        Check.IsTrue(window.IsDisposed, "Quit closes Excel's window")
     End Sub
 End Class

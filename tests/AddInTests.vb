@@ -4,13 +4,21 @@ Imports AddInSettings = Project_Magic_Beta_2.My.MySettingsProperty
 ''' <summary>The add-in's remaining ribbon jobs and the classes nothing on the ribbon calls.</summary>
 Public Class AddInTests
 
+    Shared Function ExcelWindow() As Form
+        Return Application.OpenForms.Cast(Of Form)().SingleOrDefault(Function(f) f.GetType().Name = "ExcelWindow" AndAlso f.Visible)
+    End Function
+
     Public Sub ClosePMConfirmedClosesTheWorkbookAndDisablesTheRibbon()
         Dim app = StartExcel()
         Dim wb = app.ActiveWorkbook
         app.DisplayFormulaBar = True
+        app.Visible = True
+        Ribbon().StartMsgCB.PerformClick()
         Dialogs.Answer("Yes")
-        Ribbon().PMOpenButton.PerformClick()
+        Dialogs.AllControls(ExcelWindow()).OfType(Of Button)().Single(Function(b) b.Name = "PMOpenButton").PerformClick()
         Check.IsTrue(Dialogs.Shown(0).Contains("Are you sure you want to exit PM?"), "confirmation")
+        Check.IsTrue(ExcelWindow() IsNot Nothing, "Excel's window stays")
+        Check.IsTrue(Not Ribbon().oStartTipSingleForm.Visible, "the add-in's own forms closed")
         Check.Equal(True, wb.Sheets("Controls").Range("CloseFlag").Value, "CloseFlag")
         Check.Equal(0, app.Workbooks.Count, "workbook closed")
         Check.IsTrue(app.DisplayFormulaBar, "user's formula bar restored")
@@ -19,10 +27,12 @@ Public Class AddInTests
 
     Public Sub ClosePMWithUnsavedResultsAnsweredNoLeavesAllAsItWas()
         Dim app = StartExcel()
+        app.Visible = True
         AddInSettings.Settings.SaveResultsCheck = 1
         Dialogs.Answer("No")
         Ribbon().PMOpenButton.PerformClick()
         Check.IsTrue(Dialogs.Shown(0).Contains("Result not saved"), "confirmation for unsaved results")
+        Check.IsTrue(ExcelWindow() IsNot Nothing, "Excel's window stays")
         Check.Equal(1, app.Workbooks.Count, "workbook still open")
         Check.IsTrue(Ribbon().SelectProj1Button.Enabled, "controls still enabled")
     End Sub

@@ -139,7 +139,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
             For Each wb As Workbook In Workbooks.ToList()
                 wb.Close(False)
             Next
-            If Window IsNot Nothing Then Window.Close()
+            If Window IsNot Nothing Then Window.Quit()
         End Sub
     End Class
 

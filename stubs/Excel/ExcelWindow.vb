@@ -1,6 +1,8 @@
 ' Stand-in for Excel's window: the ribbon tabs of the connected add-ins (each control clickable and
 ' showing its Label, Enabled, Checked and Visible), the status bar text, and the active workbook
-' (a tab per sheet, a grid of the used range as displayed).
+' (a tab per sheet, a grid of the used range as displayed). As Excel's own window is none of an
+' add-in's forms, a Close from code (an add-in closing its open forms) leaves it open: only Quit and
+' the window's close box close it.
 Imports System.Windows.Forms
 Imports Microsoft.Office.Tools.Ribbon
 
@@ -16,6 +18,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
         Private ReadOnly timer As New Timer With {.Interval = 200}
         Private dirty As Boolean
         Private refreshing As Boolean
+        Private closeAsked As Boolean
 
         Public Sub New(app As Application)
             Me.app = app
@@ -27,6 +30,22 @@ Namespace Global.Microsoft.Office.Interop.Excel
             AddHandler sheetTabs.SelectedIndexChanged, AddressOf SheetTabChosen
             AddHandler timer.Tick, Sub() If dirty Then RefreshAll()
             timer.Start()
+        End Sub
+
+        Friend Sub Quit()
+            closeAsked = True
+            Close()
+        End Sub
+
+        Protected Overrides Sub WndProc(ByRef m As Message)
+            ' WM_SYSCOMMAND with SC_CLOSE: the close box or Alt+F4, which a Close from code does not send.
+            If m.Msg = &H112 AndAlso (m.WParam.ToInt64() And &HFFF0) = &HF060 Then closeAsked = True
+            MyBase.WndProc(m)
+        End Sub
+
+        Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
+            e.Cancel = e.CloseReason = CloseReason.UserClosing AndAlso Not closeAsked
+            MyBase.OnFormClosing(e)
         End Sub
 
         Friend Sub MarkDirty()
