@@ -15,6 +15,8 @@ Module Fixture
     Function StartExcel() As Excel.Application
         Project_Magic_Beta_2.My.Settings.Reset()
         Project_Magic_Beta_2.My.Settings.StartupTipsCB = False
+        ' The file dialogs open here: Mono's own falls back to ~/Desktop, which a fresh machine may lack.
+        Project_Magic_Beta_2.My.Settings.LastProjDir = Sample("")
         Dim copy = Path.Combine(Path.GetTempPath(), "PMTest_" & Guid.NewGuid().ToString("N") & ".xlsx")
         File.Copy(Path.Combine(Folder, "ProjectMagic.xlsx"), copy)
         Dim app As New Excel.Application
