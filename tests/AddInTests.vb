@@ -119,5 +119,6 @@ Public Class AddInTests
         Dim compare = app.ActiveWorkbook.Sheets("Compare")
         Check.Equal(1, compare.Shapes.Count, "one picture")
         Check.Equal(compare.Range("B9").Top, CDbl(compare.Shapes.Item(1).Top), "at B9")
+        Check.Equal("CompLnkClass.Comp_DurMore100d()", compare.Shapes.Item(1).OnAction, "with its action")
     End Sub
 End Class

@@ -69,4 +69,23 @@ Public Class StartUpTests
         Check.Equal("WBS", app.ActiveWorkbook.Sheets("Setup").Range("U11").Value, "its ribbon loaded")
         app.Quit()
     End Sub
+
+    ''' <summary>Behind the licence: Excel without the workbook, or an add-in that cannot load, ends its step with a message.</summary>
+    Public Sub OpenExcelFileStepsGiveUpWhenExcelOrTheAddInFails()
+        Dim form As New frmPleaseWait
+        Dim app As New Excel.Application
+        Dialogs.Answer("OK", "OK")
+        form.xlLoadTest(app)
+        Check.IsTrue(Dialogs.Shown(0).Contains("did not load") AndAlso app.Visible, "the load test gives up and shows Excel")
+        Dim registration = Microsoft.Office.Core.COMAddIns.RegistrationFile()
+        Dim registered = IO.File.ReadAllText(registration)
+        Try
+            IO.File.WriteAllText(registration, "Project Magic Beta|" & IO.Path.Combine(Folder, "missing.dll"))
+            form.comLoad(New Excel.Application)
+        Finally
+            IO.File.WriteAllText(registration, registered)
+        End Try
+        Check.IsTrue(Dialogs.Shown(1).Contains("did not connect"), "the connection gives up")
+        app.Quit()
+    End Sub
 End Class

@@ -320,6 +320,8 @@ Public Class frmPleaseWait
                    "This may be a result of the Excel version being used on this PC." & vbNewLine & _
                    "Please send a screenshot of the error message below to support@helpdesk.example" & vbNewLine & vbNewLine & _
                    "Error Message: " & ex.Message, MsgBoxStyle.MsgBoxSetForeground)
+            excelApp.Quit()
+            Exit Sub
         End Try
 
         excelApp.Workbooks.Open(TmpWB, _
@@ -343,16 +345,26 @@ Public Class frmPleaseWait
 
         Dim chkstr As String
 
-        '; Else Wb hasnt been opened and initiated correctly, try again!
+        Dim giveUp As Date = Now.AddSeconds(10)
+
+        '; Else Wb hasnt been opened and initiated correctly, try again, for 10 seconds at most!
         Do
+            Try
+                cwkbk = xlapp.ActiveWorkbook
 
-            cwkbk = xlapp.ActiveWorkbook
+                ckwksh = cwkbk.Sheets("Setup")
 
-            ckwksh = cwkbk.Sheets("Setup")
+                ChkRng = ckwksh.Range("B11")
 
-            ChkRng = ckwksh.Range("B11")
-
-            chkstr = ChkRng.Value2
+                chkstr = ChkRng.Value2
+            Catch ex As Exception
+                ' No workbook yet, or not ready: checked again until giveUp.
+            End Try
+            If chkstr <> " Near Critical" And Now > giveUp Then
+                MsgBox("The Project Magic workbook did not load in Excel.", MsgBoxStyle.MsgBoxSetForeground)
+                xlapp.Visible = True
+                Exit Sub
+            End If
         Loop Until chkstr = " Near Critical"
 
         xlapp.Caption = ""
@@ -383,11 +395,13 @@ Public Class frmPleaseWait
                 If strDescription = "Project Magic Beta" Then
                     If Not xlapp2.COMAddIns.Item(ctr).Connect Then
 
-                        Do Until xlapp2.COMAddIns.Item(ctr).Connect = True
+                        Dim tries As Integer = 0
+                        Do Until xlapp2.COMAddIns.Item(ctr).Connect = True Or tries = 3
 
                             xlapp2.COMAddIns.Item(ctr).Connect = True
-
+                            tries = tries + 1
                         Loop
+                        If Not xlapp2.COMAddIns.Item(ctr).Connect Then Throw New Exception("The add-in Project Magic Beta did not connect.")
 
                         Exit For
                     End If

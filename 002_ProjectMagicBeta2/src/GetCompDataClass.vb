@@ -196,9 +196,12 @@ Public Class GetCompDataClass
                 msproj.FileOpen(Environ("temp") & "\PMTmp.mpp",,,,,,,,,,, MSProject.PjPoolOpen.pjPromptPool)
                 currentapp = msproj.ActiveProject
                 currentappN2 = currentapp.Name
-                ' Waits until the active project reports the temp copy's name, so every read below
-                ' comes from that file and not from another open project.
-                Do While currentappN2 <> "PMTmp"
+                ' Waits until the active project reports the temp copy's name, with or without its
+                ' extension, so every read below comes from that file and not from another open
+                ' project. After 60 seconds the run stops with an error.
+                Dim openWait As Date = Now.AddSeconds(60)
+                Do While IO.Path.GetFileNameWithoutExtension(currentappN2) <> "PMTmp"
+                    If Now > openWait Then Throw New TimeoutException("Project did not open " & Environ("temp") & "\PMTmp.mpp")
                     currentapp = msproj.ActiveProject
                     currentappN2 = currentapp.Name
                 Loop
@@ -216,7 +219,9 @@ Public Class GetCompDataClass
                 msproj.FileOpen(Environ("temp") & "\PMTmp.mpp",,,,,,,,,,, MSProject.PjPoolOpen.pjPromptPool)
                 currentapp = msproj.ActiveProject
                 currentappN2 = currentapp.Name
-                Do While currentappN2 <> "PMTmp"
+                Dim openWait As Date = Now.AddSeconds(60)
+                Do While IO.Path.GetFileNameWithoutExtension(currentappN2) <> "PMTmp"
+                    If Now > openWait Then Throw New TimeoutException("Project did not open " & Environ("temp") & "\PMTmp.mpp")
                     currentapp = msproj.ActiveProject
                     currentappN2 = currentapp.Name
                 Loop
@@ -229,7 +234,7 @@ Public Class GetCompDataClass
             xlApp.DisplayStatusBar = True
             xlApp.StatusBar = "Reading Project " & p & " Calendar..."
 
-            Dim StatusDt As Date = currentapp.StatusDate
+            Dim StatusDt As Object = currentapp.StatusDate
             Dim BaseCalCount As Integer
             Dim CalStartJ As Integer
             Dim CalRow As Excel.Range
@@ -258,6 +263,7 @@ Public Class GetCompDataClass
                 CalRow = xlWsCal.Cells.Item(1, BaseCalCount)
                 CalRow.Value2 = "P1, Cal" & CalStartJ
                 xlApp.StatusBar = "Reading Project Calendar " & CalStartJ
+                tasksE = CalStartI
                 For Each cEX In currentapp.BaseCalendars(CalStartJ).Exceptions
                     If cEX.Name = "" Then
                         ExceptionName = "Unnamed"
@@ -269,11 +275,10 @@ Public Class GetCompDataClass
                     xlWsCal.Range("C" & CalStartI).Value2 = cEX.Finish
                     CalStartI = CalStartI + 1
                 Next
-                ' Counts the exception rows in column B minus the header. Because CalStartI keeps
-                ' growing, this includes exceptions from earlier calendars too.
-                RowA = xlApp.WorksheetFunction.CountA(xlWsCal.Range("B:B")) - 1
+                ' Counts this calendar's exception rows, from tasksE, its first row; rows of
+                ' earlier calendars stay out of its column.
+                RowA = CalStartI - tasksE
                 CellH = 2
-                tasksE = 2
 
                 Try
                     For RowCounterL = 1 To RowA
@@ -488,7 +493,7 @@ skip1:
             Try
                 ' All Tasks, the ID sort and the expanded outline make Project's rows follow the
                 ' order of currentapp.Tasks. The pasted column then lines up with the rows the
-                ' task loop writes from row 5.
+                ' task loop writes from row 5, once that loop removes the lines of blank rows.
                 msproj.FilterApply("All Tasks")
                 msproj.Sort("ID")
                 msproj.SelectTaskColumn("Name")
@@ -958,9 +963,13 @@ skipResCounter:
                         GoTo skip1Dur1
                     Catch ex As Exception
                         MsgBox("There was an error during the process of Getting Assignment Group Work." & vbCrLf & "Some calculations may not be possible as a result." & vbCrLf & "Please send a screenshot of the error message below to support@helpdesk.example" & vbCrLf & vbCrLf & "Error Message: " & ex.Message, vbMsgBoxSetForeground)
+                        RowB = RowB + 1
 
                     End Try
 skip1Dur1:
+                Else
+                    ' A blank row has a line in the pasted durations but no sheet row: the line goes.
+                    xlWsCd.Range("DR" & RowB).Delete(Shift:=Excel.XlDeleteShiftDirection.xlShiftUp)
                 End If
             Next
 
@@ -1026,7 +1035,10 @@ skip1Dur1:
 
             Try
                 ' Row 1 holds column labels, so assignment rows begin at 2. ResCounter starts
-                ' again at 2 for each project.
+                ' again at 2 for each project, whose columns are emptied first. The sheet may still
+                ' be protected from a run before the workbook was reopened.
+                xlWsR.Unprotect("0112358$")
+                xlWsR.Range(If(p = 1, "A2:C", "D2:K") & xlWsR.Rows.Count).ClearContents()
                 xlWsR.Range("A1").Value2 = "1"
                 xlWsR.Range("B1").Value2 = "2"
                 xlWsR.Range("C1").Value2 = "3"
@@ -1088,7 +1100,9 @@ skip1Dur1:
                 If mppisopen1 = False And mppisopen2 = False And mppisopen3 = False Then
                     msproj.Quit(MSProject.PjSaveType.pjPromptSave)
                 Else
-                    msproj.FileClose(MSProject.PjSaveType.pjDoNotSave)
+                    ' Each temp copy was closed in the loop above: only a copy still open is closed
+                    ' here, never the user's own project.
+                    If IO.Path.GetFileNameWithoutExtension(msproj.ActiveProject.Name) = "PMTmp" Then msproj.FileClose(MSProject.PjSaveType.pjDoNotSave)
                     Try
 
                         If IO.File.Exists(Environ("temp") & "\PMTmp.mpp") = True Then
@@ -1190,13 +1204,13 @@ skip1Dur1:
             Dim LastRowRS As Integer = xlWsR.Range("D" & xlApp.Rows.Count).End(Microsoft.Office.Interop.Excel.XlDirection.xlUp).Row
             ' G returns project 1's peak for the same task and resource, or "N/A" when there is no
             ' match. H is "Yes" only when both peaks exist and differ.
-            xlWsR.Range("G2").Formula = "=IFERROR(VLOOKUP(E2,B2:C1000,2,FALSE),""N/A"")"
+            xlWsR.Range("G2").Formula = "=IFERROR(VLOOKUP(E2,$B$2:$C$1000,2,FALSE),""N/A"")"
             xlWsR.Range("H2").Formula = "=IF(G2<>""N/A"",IF(F2<>G2,""Yes"",""No""),""No"")"
             xlWsR.Range("G2:H2").AutoFill(xlWsR.Range("G2:H" & LastRowRS), Excel.XlAutoFillType.xlFillDefault)
             xlWsR.Range("G2:H" & LastRowRS).Calculate()
 
             xlWsR.Range("I2:I" & LastRowRS).RemoveDuplicates(Columns:=1,
-            Header:=Excel.XlYesNoGuess.xlYes)
+            Header:=Excel.XlYesNoGuess.xlNo)
             LastRowRS = xlWsR.Range("I" & xlApp.Rows.Count).End(Microsoft.Office.Interop.Excel.XlDirection.xlUp).Row
 
             ' J counts, for each unique project 2 task, how many of its assignments changed peak.

@@ -441,6 +441,7 @@ Public Class ModeSwitchClass
                         ' give the number of passes, so its flags must be 1 or 0.
                         intCurrSetupLink = appXL.WorksheetFunction.Match(1, rngDiagAllRows, 0)
                         shtDiagnostics("C" & intCurrSetupLink, "G" & intCurrSetupLink).BorderAround2(XlLineStyle.xlContinuous, XlBorderWeight.xlThin, 2)
+                        shtDiagnostics("A" & intCurrSetupLink).Value = 0
                     Next i
                 Else
                     'do nothing
@@ -705,7 +706,7 @@ Public Class ModeSwitchClass
                 For j = 24 To 31
                     rg1 = sht13("S" & j & ":T" & j)
                     rg2 = sht13("U" & j)
-                    ch1 = CType(sht13.Shapes.AddChart2(), Excel.Chart)
+                    ch1 = sht13.Shapes.AddChart().Chart
 
                     ax1 = ch1.Axes(Excel.XlAxisType.xlValue, Excel.XlAxisGroup.xlPrimary)
 
@@ -759,7 +760,7 @@ Public Class ModeSwitchClass
 
                     'Series formats
                     Try
-                        mySeries = ch1.SeriesCollection
+                        mySeries = ch1.SeriesCollection(1)
                         mySeries.Format.Line.Weight = 1
                     Catch errmsg As Exception
                         MsgBox("ToCompare failed, section mySeries.  Err Message: " + errmsg.Message)
@@ -849,6 +850,10 @@ Public Class ModeSwitchClass
             'Clear titles
             sht13("S23:U31").ClearContents()
         Catch errMsg As Exception
+            MsgBox("There was an error caused by the ""To Single"" subroutine, section 1." + vbCrLf + _
+                   "Some functionality may be compromised as a result." + vbCrLf + _
+                   "Please send a screenshot of the error message below to support@sched-helpdesk.example" + vbCrLf + vbCrLf + _
+                   "Error Message: " + errMsg.Message, MsgBoxStyle.MsgBoxSetForeground)
         End Try
 
         Try
@@ -900,7 +905,7 @@ Public Class ModeSwitchClass
                         ' "Analyze 1st" is shown until Diag_RunTime is filled. Both clear routines
                         ' empty it, so this text returns after a clear.
                         sht13("S" & i).Formula = "=IF(COUNTA(Proj1_UniqID)=0,"""",IF(Diag_RunTime="""",""Analyze 1st"",COUNTIF(DCMA_Count,1)))"
-                        sht13("U" & i).Formula = "=S29/(15-COUNTIF(DCMA_Results,""N/A""))"
+                        sht13("U" & i).Formula = "=S29/(14-COUNTIF(DCMA_Results,""N/A""))"
 
                     Case 30
                         sht13("R" & i).Value = " Std Set Correct (of 15)"

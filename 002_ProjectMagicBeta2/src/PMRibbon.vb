@@ -21,6 +21,7 @@ Public Class PMRibbon
     Dim shpLnkClass As New SetLinksClass
     Dim isActivated As Boolean
     Dim gr As IsGenuineResult
+    Dim uiContext As System.Threading.SynchronizationContext
 
     Public Sub TryEmail()
         Try
@@ -29,9 +30,9 @@ Public Class PMRibbon
             'create a mail message
             Dim mail As New System.Net.Mail.MailMessage
 
-            'set user id and login password for email acct we will send from
+            'set user id and login password (from the environment) for email acct we will send from
             client.UseDefaultCredentials = False
-            client.Credentials = New System.Net.NetworkCredential("activation@fabrikam.example", "<SMTP_PASSWORD>")
+            client.Credentials = New System.Net.NetworkCredential("activation@fabrikam.example", Environ("PM_SMTP_PASSWORD"))
             client.Port = 587
             client.EnableSsl = True
             client.Host = "smtp.gmail.com"
@@ -342,10 +343,6 @@ Public Class PMRibbon
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As RibbonControlEventArgs) Handles PMOpenButton.Click
         Dim result As DialogResult
-        For i As Integer = Application.OpenForms.Count - 1 To 0 Step -1
-            Dim form As Form = Application.OpenForms(i)
-            form.Close()
-        Next
 
         If My.Settings.SaveResultsCheck = 1 Then
             result = MessageBox.Show("Are you sure? Result not saved.", _
@@ -362,6 +359,10 @@ Public Class PMRibbon
                 Exit Sub
             End If
         End If
+        For i As Integer = Application.OpenForms.Count - 1 To 0 Step -1
+            Dim form As Form = Application.OpenForms(i)
+            form.Close()
+        Next
         Me.SuspendLayout()
         Globals.ThisAddIn.Application.ScreenUpdating = False
         Dim xlApp As Excel.Application
@@ -426,9 +427,9 @@ Public Class PMRibbon
         Dim SelectFileDir As String
 
         If My.Settings.AnalysisMode = "Compare" Then
-            Dim oComparePickFilesForm As New PickFilesForm
+            If oSelectFilesForm.IsDisposed Then oSelectFilesForm = New PickFilesForm
             CompOptionsTog.Enabled = True
-            oComparePickFilesForm.Show()
+            oSelectFilesForm.Show()
             Exit Sub
         End If
 
@@ -759,7 +760,7 @@ Public Class PMRibbon
                 oWS_Setup = Nothing
                 oWB = Nothing
                 oApp = Nothing
-                Exit Sub
+                GoTo SaveAndRedraw
             ElseIf answer = vbNo Then    ' Set back to Setup Page, run analysis button is pressed when user is ready   
                 oWS_Setup.Select()
                 SaveResults.Enabled = False
@@ -796,7 +797,7 @@ Public Class PMRibbon
                 oWS_Setup = Nothing
                 oWB = Nothing
                 oApp = Nothing
-                Exit Sub
+                GoTo SaveAndRedraw
             End If
         ElseIf My.Settings.p1DataLoaded And SaveResults.Enabled Then        'If results have not been saved yet and project data is loaded
             Dim answer As Integer = MsgBox("External option changed.  Would you like to re-run analysis to see updated results?", vbYesNoCancel)
@@ -827,7 +828,7 @@ Public Class PMRibbon
                 oWS_Setup = Nothing
                 oWB = Nothing
                 oApp = Nothing
-                Exit Sub
+                GoTo SaveAndRedraw
             ElseIf answer = vbNo Then    ' Set back to Setup Page, run analysis button is pressed when user is ready   
                 oWS_Setup.Select()
                 RunAnalysisButton.Enabled = True
@@ -867,7 +868,7 @@ Public Class PMRibbon
                 oWS_Setup = Nothing
                 oWB = Nothing
                 oApp = Nothing
-                Exit Sub
+                GoTo SaveAndRedraw
             End If
         Else                                                                  'Otherwise, just change the value
             If ResetExternals Then
@@ -888,15 +889,15 @@ Public Class PMRibbon
         If CurrSheet.Name = "Setup" Then
             SetupToggle.Checked = True
             DiagToggle.Checked = False
-            CompareToggle.Checked = False
+            CompResultsTog.Checked = False
         ElseIf CurrSheet.Name = "Diagnostics" Then
             SetupToggle.Checked = False
             DiagToggle.Checked = True
-            CompareToggle.Checked = False
+            CompResultsTog.Checked = False
         ElseIf CurrSheet.Name = "Compare" Then
             SetupToggle.Checked = False
             DiagToggle.Checked = False
-            CompareToggle.Checked = True
+            CompResultsTog.Checked = True
         End If
 
         oRangeExtWS = Nothing
@@ -908,6 +909,7 @@ Public Class PMRibbon
         oWS_P1Data = Nothing
         oWB = Nothing
         oApp = Nothing
+SaveAndRedraw:
         My.Settings.Save()
         Globals.ThisAddIn.Application.ScreenUpdating = True
     End Sub
@@ -1101,15 +1103,15 @@ Public Class PMRibbon
         If CurrSheet.Name = "Setup" Then
             SetupToggle.Checked = True
             DiagToggle.Checked = False
-            CompareToggle.Checked = False
+            CompResultsTog.Checked = False
         ElseIf CurrSheet.Name = "Diagnostics" Then
             SetupToggle.Checked = False
             DiagToggle.Checked = True
-            CompareToggle.Checked = False
+            CompResultsTog.Checked = False
         ElseIf CurrSheet.Name = "Compare" Then
             SetupToggle.Checked = False
             DiagToggle.Checked = False
-            CompareToggle.Checked = True
+            CompResultsTog.Checked = True
         End If
 
 
@@ -1342,6 +1344,8 @@ Public Class PMRibbon
 
             ' Set the function to handle the process exit event 
             AddHandler p.Exited, AddressOf p_Exited
+            ' The exit event comes on another thread: the re-check is handed back to this one.
+            uiContext = New WindowsFormsSynchronizationContext()
             ' Start the process 
             p.Start()
         End If
@@ -1353,7 +1357,7 @@ Public Class PMRibbon
         RemoveHandler p.Exited, AddressOf p_Exited
 
         Dim checkDelegate As New IsActivatedDelegate(AddressOf CheckIfActivated)
-        checkDelegate.Invoke()
+        uiContext.Post(Sub(state) checkDelegate.Invoke(), Nothing)
     End Sub
 
     Private Delegate Sub IsActivatedDelegate()

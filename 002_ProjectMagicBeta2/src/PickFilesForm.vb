@@ -30,10 +30,10 @@ Public Class PickFilesForm
                 DataGridForFiles.Rows.Add()
                 DataGridForFiles.Rows(0).Cells(0).Value = "Earliest"
                 DataGridForFiles.Rows(0).Cells(1).Value = objSheet.Range("Setup_FileName").Value
-                ' Only the first file is restored on load. Its date comes from the saved path,
-                ' while its name comes from the sheet.
-                DataGridForFiles.Rows(0).Cells(2).Value = CStr(File.GetLastWriteTime(My.Settings.Proj1_FilePath))
-                p1FullPath = My.Settings.Proj1_FilePath
+                ' Only the first file is restored on load. Its name, path and date come from this
+                ' workbook's Setup and Controls sheets.
+                DataGridForFiles.Rows(0).Cells(2).Value = CStr(File.GetLastWriteTime(.Sheets("Controls").Range("Proj1_FilePath").Value))
+                p1FullPath = .Sheets("Controls").Range("Proj1_FilePath").Value
                 SelectP1Button.Text = "Select Next Project File"
             End If
 

@@ -153,18 +153,36 @@ Public Class RunAnalysisClass
         ' Both copies come from the same file. PMTmp is used for the slack and split counts.
         ' PMTmp_CritTests is used by CritTests, which changes constraints and durations and closes
         ' its copy without saving, so the user's file is never altered.
-        FileCopy(My.Settings.Proj1_FilePath, Environ("temp") & "\PMTmp.mpp")
-        FileCopy(My.Settings.Proj1_FilePath, Environ("temp") & "\PMTmp_CritTests.mpp")
-        mpApplication.FileOpen(Environ("temp") & "\PMTmp.mpp",,,,,,,,,,, Microsoft.Office.Interop.MSProject.PjPoolOpen.pjPromptPool)
+        Dim mpProj As Microsoft.Office.Interop.MSProject.Project
+        Try
+            FileCopy(My.Settings.Proj1_FilePath, Environ("temp") & "\PMTmp.mpp")
+            FileCopy(My.Settings.Proj1_FilePath, Environ("temp") & "\PMTmp_CritTests.mpp")
+            mpApplication.FileOpen(Environ("temp") & "\PMTmp.mpp",,,,,,,,,,, Microsoft.Office.Interop.MSProject.PjPoolOpen.pjPromptPool)
 
-        Dim mpProj As Microsoft.Office.Interop.MSProject.Project = mpApplication.ActiveProject
-        Dim mpProjName As String = mpProj.Name
-        ' Waits until FileOpen has made the copy the active project. There is no timeout, so this
-        ' spins for as long as the active name never becomes PMTmp.
-        Do While mpProjName <> "PMTmp"
             mpProj = mpApplication.ActiveProject
-            mpProjName = mpProj.Name
-        Loop
+            Dim mpProjName As String = mpProj.Name
+            ' Waits until FileOpen has made the copy the active project, with or without its
+            ' extension in the name, for 60 seconds at most.
+            Dim openWait As Date = Now.AddSeconds(60)
+            Do While IO.Path.GetFileNameWithoutExtension(mpProjName) <> "PMTmp"
+                If Now > openWait Then Throw New TimeoutException("Project did not open " & Environ("temp") & "\PMTmp.mpp")
+                mpProj = mpApplication.ActiveProject
+                mpProjName = mpProj.Name
+            Loop
+        Catch ex As Exception
+            ' The schedule could not be copied or opened: Project, if started here, quits and
+            ' Excel is given back its settings.
+            MsgBox("There was an error caused by the Single File Analysis, while opening a copy of the project file." & vbNewLine & _
+                   "Please send a screenshot of the error message below to support@helpdesk.example" & vbNewLine & vbNewLine & _
+                   "Error Message: " & ex.Message, MsgBoxStyle.MsgBoxSetForeground)
+            If MSPisOpen = False Then mpApplication.Quit(Microsoft.Office.Interop.MSProject.PjSaveType.pjDoNotSave)
+            xlapp.Cursor = Excel.XlMousePointer.xlDefault
+            xlapp.StatusBar = False
+            xlapp.EnableEvents = True
+            xlapp.DisplayAlerts = True
+            xlapp.ScreenUpdating = True
+            Exit Sub
+        End Try
         mpProj = Nothing
         ' Recalculates so slack and duration values in the copy are current before they are read.
         mpApplication.CalculateAll()
@@ -493,7 +511,7 @@ Public Class RunAnalysisClass
             End Try
             Try
                 ' An open failure is ignored. The loop below then waits for a project named
-                ' PMTmp_CritTests and has no timeout.
+                ' PMTmp_CritTests for 60 seconds at most.
                 mpApplicationCrit.FileOpen(Environ("temp") & "\PMTmp_CritTests.mpp",,,,,,,,,,, Microsoft.Office.Interop.MSProject.PjPoolOpen.pjPromptPool)
             Catch ex As Exception
             End Try
@@ -502,7 +520,9 @@ Public Class RunAnalysisClass
             Try
                 mpProjCrit = mpApplicationCrit.ActiveProject
                 mpProjNameCrit = mpProjCrit.Name
-                Do While mpProjNameCrit <> "PMTmp_CritTests"
+                Dim openWaitCrit As Date = Now.AddSeconds(60)
+                Do While IO.Path.GetFileNameWithoutExtension(mpProjNameCrit) <> "PMTmp_CritTests"
+                    If Now > openWaitCrit Then Throw New TimeoutException("Project did not open " & Environ("temp") & "\PMTmp_CritTests.mpp")
                     mpProjCrit = mpApplicationCrit.ActiveProject
                     mpProjNameCrit = mpProjCrit.Name
                 Loop
@@ -730,12 +750,16 @@ Public Class RunAnalysisClass
                     'Takes the predecessor text and the number of FS links in the row
                     ParseFS = xlSheet_p1Data.Range("K" & CStr(iLoopCount)).Text
                     CountFS = xlSheet_p1Data.Range("DS" & CStr(iLoopCount)).Value2
-                    ' CountFS entries are taken from the left of the list, split at commas, and
-                    ' the last pass takes the rest of the text whole. Example: "12FS+1d,15FS"
-                    ' gives "12FS+1d" and then "15FS".
+                    ' The CountFS entries holding FS are taken from the left of the list, split at
+                    ' commas; entries without FS (SS, SF, FF or a bare ID) are passed over, and the
+                    ' last entry is taken whole. Example: "3SS,12FS+1d,15FS" gives "12FS+1d" and
+                    ' then "15FS".
                     For jLoopCount = 1 To CountFS
                         LaterFingCol = Earlieridcol + jLoopCount
-                        If jLoopCount < CountFS Then
+                        Do While InStr(1, ParseFS, ",") > 0 And InStr(1, Left(ParseFS, InStr(1, ParseFS, ",")), "FS") = 0
+                            ParseFS = Right(ParseFS, Len(ParseFS) - InStr(1, ParseFS, ","))
+                        Loop
+                        If InStr(1, ParseFS, ",") > 0 Then
                             Laterstartfinish = InStr(1, ParseFS, ",") 'Position of the first comma
                             idonlyFS = Left(ParseFS, Laterstartfinish - 1) 'Text before the first comma
                             ParseFS = Right(ParseFS, Len(ParseFS) - Laterstartfinish) 'Stores the rightmost characters after the first comma.

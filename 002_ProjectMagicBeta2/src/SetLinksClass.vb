@@ -31,6 +31,7 @@ Public Class SetLinksClass
         Dim picFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "link_go.png")
         My.Resources.link_go.Save(picFile)
         shp = ExlCompare.Shapes.AddPicture(picFile, Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoFalse, L, T, W, H)
+        shp.Name = "Picture 7"
 
         'shape collection
         shps = ExlCompare.Shapes
@@ -40,8 +41,8 @@ Public Class SetLinksClass
             'make sure it is a picture, then do it 
             If InStr(shp.Name, "Picture") Then
                 Select Case shp.Name
-                    ' The action is bound by the name Excel assigned, not to the shape added
-                    ' above; renaming or adding pictures changes which one receives it.
+                    ' The picture added above is given this name, so it receives the action
+                    ' whatever name Excel assigned it.
                     Case "Picture 7"
                         shp.OnAction = "CompLnkClass.Comp_DurMore100d()"
                 End Select

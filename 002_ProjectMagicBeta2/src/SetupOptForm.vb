@@ -218,20 +218,21 @@ Public Class SetupOptForm
 
         Dim xlApp As Microsoft.Office.Interop.Excel.Application = Globals.ThisAddIn.Application
 
-        ' These are turned off while the sheet is written cell by cell. Screen updating is turned
-        ' back on before the analysis runs.
-        xlApp.ScreenUpdating = False
-        xlApp.EnableEvents = False
-        xlApp.DisplayAlerts = False
-
         Dim xlRange As Microsoft.Office.Interop.Excel.Range
         Dim xlSheet As Microsoft.Office.Interop.Excel.Worksheet
         Dim xlBook As Microsoft.Office.Interop.Excel.Workbook
 
         xlBook = xlApp.ActiveWorkbook
         xlBook.Activate()
-        ' Throws if the active workbook has no sheet named "Diagnostics".
+        ' Throws if the active workbook has no sheet named "Diagnostics", before any setting below
+        ' is changed.
         xlSheet = xlBook.Sheets("Diagnostics")
+
+        ' These are turned off while the sheet is written cell by cell. Screen updating is turned
+        ' back on before the analysis runs.
+        xlApp.ScreenUpdating = False
+        xlApp.EnableEvents = False
+        xlApp.DisplayAlerts = False
 
         'set slack tests True/False
 
@@ -392,6 +393,9 @@ Public Class SetupOptForm
         ' to column I.
         If testcount < 1 Then
             MsgBox("Select at least one test to run analysis")
+            xlApp.ScreenUpdating = True
+            xlApp.EnableEvents = True
+            xlApp.DisplayAlerts = True
             xlRange = Nothing
             xlSheet = Nothing
             xlBook = Nothing

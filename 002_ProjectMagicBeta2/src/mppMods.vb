@@ -104,7 +104,10 @@ Public Class mppMods
         FileCopy(My.Settings.Proj1_FilePath, Environ("temp") & "\PMTmp.mpp")
         msproj.FileOpen(Environ("temp") & "\PMTmp.mpp",,,,,,,,,,, MSProject.PjPoolOpen.pjPromptPool)
         currentapp = msproj.ActiveProject
-        Do While currentapp.Name <> "PMTmp"
+        ' Waits for the copy, named with or without its extension, for 60 seconds at most.
+        Dim openWait As Date = Now.AddSeconds(60)
+        Do While IO.Path.GetFileNameWithoutExtension(currentapp.Name) <> "PMTmp"
+            If Now > openWait Then Throw New TimeoutException("Project did not open " & Environ("temp") & "\PMTmp.mpp")
             currentapp = msproj.ActiveProject
         Loop
         msproj.CalculateAll()
@@ -157,7 +160,8 @@ Public Class mppMods
         '================================Time Units=======================================================
         Try
             ' The Duration column is copied as Project shows it, with its unit, e.g. "2w". The
-            ' paste lines up with the rows the task loop writes from row 5.
+            ' paste lines up with the rows the task loop writes from row 5, once that loop removes
+            ' the lines of blank rows.
             msproj.FilterApply("All Tasks")
             msproj.Sort("ID")
             msproj.OutlineShowSubTasks()
@@ -203,6 +207,9 @@ Public Class mppMods
                     MsgBox("There was an error during data importation." & vbCrLf & "Some calculations may not be possible as a result." & vbCrLf & "Please send a screenshot of the error message below to support@helpdesk.example" & vbCrLf & vbCrLf & "Error Message: " & ex.Message, vbMsgBoxSetForeground)
                 End Try
                 RowB = RowB + 1
+            Else
+                ' A blank row has a line in the pasted durations but no sheet row: the line goes.
+                xlWsCd.Range("DR" & RowB).Delete(Shift:=Excel.XlDeleteShiftDirection.xlShiftUp)
             End If
         Next
 

@@ -59,6 +59,8 @@ Namespace Global.Microsoft.Office.Core
             End Get
             Set(value As Boolean)
                 If value AndAlso _Object Is Nothing Then
+                    ' As in Office, an add-in whose assembly cannot be loaded stays disconnected.
+                    If Not File.Exists(AssemblyPath) Then Return
                     ' The add-in's assembly, as loaded already in this process or from its registered path.
                     Dim asmName = AssemblyName.GetAssemblyName(AssemblyPath).Name
                     Dim asm = AppDomain.CurrentDomain.GetAssemblies().FirstOrDefault(Function(a) a.GetName().Name = asmName)

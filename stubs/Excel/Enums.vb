@@ -39,6 +39,9 @@ Namespace Global.Microsoft.Office.Interop.Excel
         xlSheetVisible = -1
         xlSheetHidden = 0
     End Enum
+    Public Enum XlDeleteShiftDirection
+        xlShiftUp = -4162
+    End Enum
     Public Enum XlPasteType
         xlPasteValues = -4163
     End Enum

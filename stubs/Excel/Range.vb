@@ -313,6 +313,13 @@ Namespace Global.Microsoft.Office.Interop.Excel
             Application.Changed()
         End Sub
 
+        ''' <summary>Deletes the cells; those below move up into their place.</summary>
+        Public Sub Delete(Optional Shift As XlDeleteShiftDirection = XlDeleteShiftDirection.xlShiftUp)
+            Worksheet.CheckWritable()
+            XLRange.Delete(XLShiftDeletedCells.ShiftCellsUp)
+            Application.Changed()
+        End Sub
+
         Public Sub Calculate()
             Worksheet.Parent.XL.RecalculateAllFormulas()
         End Sub
@@ -610,8 +617,8 @@ Namespace Global.Microsoft.Office.Interop.Excel
             Return s
         End Function
 
-        Public Function AddChart2(Optional Style As Object = Nothing, Optional XlChartType As Object = Nothing, Optional Left As Object = Nothing, Optional Top As Object = Nothing,
-                                  Optional Width As Object = Nothing, Optional Height As Object = Nothing, Optional NewLayout As Object = Nothing) As Object
+        Public Function AddChart(Optional XlChartType As Object = Nothing, Optional Left As Object = Nothing, Optional Top As Object = Nothing,
+                                 Optional Width As Object = Nothing, Optional Height As Object = Nothing) As Shape
             sheet.Parent.PictureCount += 1
             Dim s As New Shape("Chart " & sheet.Parent.PictureCount)
             list.Add(s)

@@ -140,13 +140,13 @@ Namespace Global.Microsoft.Office.Interop.MSProject
                    End Function
         End Function
 
-        ''' <summary>Shows the rows that pass the named filter; "All Tasks" shows every task.</summary>
+        ''' <summary>Shows the rows that pass the named filter; "All Tasks" shows every row, blank rows (Nothing) too.</summary>
         Public Function FilterApply(Optional Name As String = "All Tasks", Optional Highlight As Object = Nothing) As Boolean
-            Dim tasks = ActiveProject.TaskList.Where(Function(t) t IsNot Nothing)
+            Dim tasks = ActiveProject.TaskList.AsEnumerable()
             If Not Name.Equals("All Tasks", StringComparison.OrdinalIgnoreCase) Then
                 If Not filters.ContainsKey(Name) Then Throw New COMException("The filter """ & Name & """ does not exist.")
                 Dim tests = filters(Name)
-                tasks = tasks.Where(Function(t) tests.All(Function(f) f(t)))
+                tasks = tasks.Where(Function(t) t IsNot Nothing AndAlso tests.All(Function(f) f(t)))
             End If
             shown = tasks.ToList()
             selected = shown.Take(1).ToList()
@@ -156,9 +156,16 @@ Namespace Global.Microsoft.Office.Interop.MSProject
         Public Function Sort(Optional Key1 As Object = Nothing, Optional Ascending1 As Object = True, Optional Key2 As Object = Nothing, Optional Ascending2 As Object = Nothing,
                              Optional Key3 As Object = Nothing, Optional Ascending3 As Object = Nothing, Optional Renumber As Object = Nothing, Optional Outline As Object = Nothing) As Boolean
             Dim key = CStr(Key1)
-            Dim ordered = shown.OrderBy(Function(t) t.Field(key), Comparer(Of Object).Create(AddressOf CompareValues)).ToList()
+            Dim ordered = shown.Where(Function(t) t IsNot Nothing).OrderBy(Function(t) t.Field(key), Comparer(Of Object).Create(AddressOf CompareValues)).ToList()
             If Ascending1 IsNot Nothing AndAlso Not CBool(Ascending1) Then ordered.Reverse()
-            shown = ordered
+            ' Blank rows keep their places; the tasks, in order, fill the others.
+            Dim nextTask As Integer = 0
+            For row = 0 To shown.Count - 1
+                If shown(row) IsNot Nothing Then
+                    shown(row) = ordered(nextTask)
+                    nextTask += 1
+                End If
+            Next
             Return True
         End Function
 
@@ -195,7 +202,7 @@ Namespace Global.Microsoft.Office.Interop.MSProject
 
         ''' <summary>Puts the selected column's text, as written in the file, on the clipboard, one row a line.</summary>
         Public Function EditCopy() As Boolean
-            System.Windows.Forms.Clipboard.SetText(String.Join(vbCrLf, selected.Select(Function(t) t.RawText(selectedColumn))) & vbCrLf)
+            System.Windows.Forms.Clipboard.SetText(String.Join(vbCrLf, selected.Select(Function(t) If(t Is Nothing, "", t.RawText(selectedColumn)))) & vbCrLf)
             Return True
         End Function
 
