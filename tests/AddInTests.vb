@@ -29,8 +29,10 @@ Public Class AddInTests
         Dim app = StartExcel()
         app.Visible = True
         AddInSettings.Settings.SaveResultsCheck = 1
+        Ribbon().CompOptionsTog.PerformClick()
         Dialogs.Answer("No")
         Ribbon().PMOpenButton.PerformClick()
+        Check.IsTrue(Ribbon().oSingleCBForm.Visible, "the add-in's forms stay open")
         Check.IsTrue(Dialogs.Shown(0).Contains("Result not saved"), "confirmation for unsaved results")
         Check.IsTrue(ExcelWindow() IsNot Nothing, "Excel's window stays")
         Check.Equal(1, app.Workbooks.Count, "workbook still open")

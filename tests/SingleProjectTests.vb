@@ -59,6 +59,37 @@ Public Class SingleProjectTests
         Check.Equal(diag.Range("H29").Value, diag.Range("C29").Comment.Text(), "comment from column H")
         Check.Equal("Diagnostics", app.ActiveSheet.Name, "Diagnostics shown")
         Check.IsTrue(Ribbon().SaveResults.Enabled AndAlso Ribbon().DiagToggle.Checked, "results state")
+        ' FS links among links of other types, or among bare IDs, are the ones checked.
+        Dim data = app.ActiveWorkbook.Sheets("proj1_data")
+        data.Range("K7").Value = "5,2FS,4FS"
+        data.Range("K8").Value = "2SS,3FS+2d"
+        Ribbon().RunAnalysisButton.PerformClick()
+        Check.Equal("Y", data.Range("DT7").Value, "Build's FS link to Test, past a bare ID")
+        Check.Equal("Y", data.Range("DT8").Value, "Test's FS link to Build, past an SS link to Design")
+    End Sub
+
+    ''' <summary>An analysis that cannot start gives Excel back its screen, events and alerts.</summary>
+    Public Sub AnalyzeThatCannotStartGivesExcelBackItsSettings()
+        Dim app = StartExcel()
+        Dim copy = IO.Path.Combine(IO.Path.GetTempPath(), "PMTest_" & Guid.NewGuid().ToString("N") & ".mpp")
+        IO.File.Copy(Sample("Schedule_v1.mpp"), copy)
+        ChooseFile(app, copy)
+        Dialogs.Answer("OK")
+        Ribbon().GetDataButton.PerformClick()
+        IO.File.Delete(copy)
+        Ribbon().oSingleCBForm.SetupForm_Sliders.PerformClick()
+        Dialogs.Answer("OK")
+        Ribbon().RunAnalysisButton.PerformClick()
+        Check.IsTrue(Dialogs.Shown(1).Contains("while opening a copy of the project file"), "the missing file is reported")
+        Check.IsTrue(app.ScreenUpdating AndAlso app.EnableEvents AndAlso app.DisplayAlerts, "settings back after a missing file")
+        Dim other = IO.Path.Combine(IO.Path.GetTempPath(), "PMTest_" & Guid.NewGuid().ToString("N") & ".xlsx")
+        IO.File.Copy(IO.Path.Combine(Folder, "ProjectMagic.xlsx"), other)
+        app.Workbooks.Open(other).Sheets("Diagnostics").Name = "Other"
+        Try
+            Ribbon().RunAnalysisButton.PerformClick()
+        Catch ex As Exception
+        End Try
+        Check.IsTrue(app.ScreenUpdating AndAlso app.EnableEvents AndAlso app.DisplayAlerts, "settings kept with another workbook active")
     End Sub
 
     Public Sub SetupOptFormButtonsTickWhatTheySay()
@@ -84,6 +115,7 @@ Public Class SingleProjectTests
         Ribbon().oSingleCBForm.SetupForm_OkButton.PerformClick()
         Check.IsTrue(Dialogs.Shown(1).Contains("Select at least one test"), "message")
         Check.Equal(Nothing, Cell(app, "Diagnostics", "Diag_RunTime"), "no analysis run")
+        Check.IsTrue(app.ScreenUpdating AndAlso app.EnableEvents AndAlso app.DisplayAlerts, "screen, events and alerts back on")
     End Sub
 
     Public Sub SelectFileRecordsTheChosenFile()
@@ -106,7 +138,11 @@ Public Class SingleProjectTests
     Public Sub ClearDataEmptiesTheSheetsAndResetsTheRibbon()
         Dim app = StartExcel()
         GetData(app)
+        Dim diag = app.ActiveWorkbook.Sheets("Diagnostics")
+        diag.Range("A30").Value = 1
+        diag.Range("A40").Value = 1
         Ribbon().GetDataButton.PerformClick()
+        Check.IsTrue(diag.Range("A30").Value = 0 AndAlso diag.Range("A40").Value = 0, "every link flag reset")
         Check.Equal(Nothing, Cell(app, "proj1_data", "C4"), "proj1_data emptied")
         Check.Equal(Nothing, Cell(app, "Calendar", "A2"), "Calendar emptied")
         Check.Equal(Nothing, Cell(app, "Setup", "B6"), "file name cleared")
@@ -150,7 +186,7 @@ Public Class SingleProjectTests
         Check.Equal(1, Cell(app, "Controls", "Controls_RiskPlusCheck"), "and switches Risk+ on")
         Dialogs.Answer("Cancel")
         Ribbon().ExternalsTog.PerformClick()
-        Check.IsTrue(Not Ribbon().ExternalsTog.Checked, "Cancel puts Externals back")
+        Check.IsTrue(Not Ribbon().ExternalsTog.Checked AndAlso app.ScreenUpdating, "Cancel puts Externals back, and the screen redraws")
         Check.Equal(1, Cell(app, "Controls", "Controls_IgnoreExtTest"), "and its cell")
         Dialogs.Answer("No")
         Ribbon().ExternalsTog.PerformClick()
