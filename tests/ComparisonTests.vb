@@ -81,6 +81,45 @@ Public Class ComparisonTests
         Check.IsTrue(Dialogs.Shown.Last().Contains("Data Load Complete"), "pop-up")
     End Sub
 
+    ''' <summary>
+    ''' Get Data on a workbook reopened after a run (Rsrcs protected, old rows left), with a second
+    ''' project that has no status date, two calendars, a task in weeks after its blank row and one
+    ''' more assignment on its first task.
+    ''' </summary>
+    Public Sub GetDataReadsAnEditedSecondProjectIntoAReopenedWorkbook()
+        Dim app = StartExcel()
+        Dim doc = XDocument.Load(Sample("Schedule_v2.mpp"))
+        doc.Root.Attribute("StatusDate").Remove()
+        doc.Root.Element("Calendar").AddAfterSelf(New XElement("Calendar", New XAttribute("Name", "Night Shift"),
+            New XElement("Exception", New XAttribute("Name", "Shutdown"), New XAttribute("Start", "2026-07-01"), New XAttribute("Finish", "2026-07-02"))))
+        Dim tasks = doc.Root.Elements("Task").ToList()
+        tasks(1).Add(New XElement("Assignment", New XAttribute("ResourceName", "Reviewer"), New XAttribute("Work", "8h"), New XAttribute("Peak", "0.5")))
+        tasks.Last().SetAttributeValue("Duration", "1w")
+        Dim edited = IO.Path.Combine(IO.Path.GetTempPath(), "PMTest_" & Guid.NewGuid().ToString("N") & ".mpp")
+        doc.Save(edited)
+        Dim rsrcs = app.ActiveWorkbook.Sheets("Rsrcs")
+        rsrcs.Range("E20").Value = "9, Gone"
+        rsrcs.Protect("0112358$")
+        Ribbon().CompareToggle.PerformClick()
+        Ribbon().SelectProj1Button.PerformClick()
+        Dim pick = Application.OpenForms.OfType(Of PickFilesForm)().Last()
+        PickFile(Sample("Schedule_v1.mpp"))
+        pick.SelectP1Button.PerformClick()
+        PickFile(edited)
+        pick.SelectP1Button.PerformClick()
+        Dialogs.Answer("No")
+        pick.FileFormOkButton.PerformClick()
+        Dialogs.Answer("OK")
+        Ribbon().GetDataButton.PerformClick()
+        Check.Equal("Not Set", Cell(app, "Setup", "Setup_StatusDateP2"), "no status date")
+        Check.Equal(New Date(2026, 7, 2), Cell(app, "Calendar2", "E3"), "the second calendar's own days")
+        Check.Equal(Nothing, Cell(app, "Calendar2", "E4"), "and no others")
+        Check.Equal("w", Cell(app, "proj2_data", "DR11"), "unit of the task after the blank row")
+        Dim peaks = Enumerable.Range(2, 8).Where(Function(r) CStr(rsrcs.Range("E" & r).Value) = "3, Build Crew").Select(Function(r) CStr(rsrcs.Range("H" & r).Value)).ToList()
+        Check.Equal("Yes", peaks.Single(), "changed peak found past the extra assignment")
+        Check.Equal(Nothing, rsrcs.Range("E20").Value, "the earlier run's rows cleared")
+    End Sub
+
     Public Sub AnalyzeRunsTheComparisonAndRiskPlusReRunCountsChangedLinks()
         Dim app = StartExcel()
         GetBothProjects(app)
