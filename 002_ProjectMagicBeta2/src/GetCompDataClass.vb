@@ -1101,8 +1101,11 @@ skip1Dur1:
                     msproj.Quit(MSProject.PjSaveType.pjPromptSave)
                 Else
                     ' Each temp copy was closed in the loop above: only a copy still open is closed
-                    ' here, never the user's own project.
-                    If IO.Path.GetFileNameWithoutExtension(msproj.ActiveProject.Name) = "PMTmp" Then msproj.FileClose(MSProject.PjSaveType.pjDoNotSave)
+                    ' here, never the user's own project. With no project left open, none is.
+                    Try
+                        If IO.Path.GetFileNameWithoutExtension(msproj.ActiveProject.Name) = "PMTmp" Then msproj.FileClose(MSProject.PjSaveType.pjDoNotSave)
+                    Catch ex As Exception
+                    End Try
                     Try
 
                         If IO.File.Exists(Environ("temp") & "\PMTmp.mpp") = True Then

@@ -1,6 +1,7 @@
 ' Stand-in for MS Project (Microsoft.Office.Interop.MSProject): it schedules nothing. FileOpen
 ' reads a project file in the stand-in's XML form, whatever its extension; filters, sorts,
-' selections, the Duration10 formula and EditCopy work on the tasks read.
+' selections, the Duration10 formula and EditCopy work on the tasks read; as in Project, the
+' All Tasks view shows blank rows too, and EditCopy copies them as empty lines.
 Imports System.Globalization
 Imports System.Runtime.InteropServices
 Imports System.Text.RegularExpressions
