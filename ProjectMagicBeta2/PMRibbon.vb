@@ -341,7 +341,7 @@ Public Class PMRibbon
 
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As RibbonControlEventArgs) Handles PMOpenButton.Click
+    Private Sub PMOpenButton_Click(ByVal sender As System.Object, ByVal e As RibbonControlEventArgs) Handles PMOpenButton.Click
         Dim result As DialogResult
 
         If My.Settings.SaveResultsCheck = 1 Then
@@ -1266,7 +1266,7 @@ SaveAndRedraw:
 
     End Sub
 
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As RibbonControlEventArgs) Handles PurchasePM.Click
+    Private Sub PurchasePM_Click(ByVal sender As System.Object, ByVal e As RibbonControlEventArgs) Handles PurchasePM.Click
         Try
             System.Diagnostics.Process.Start("http://www.fabrikam.example/store/purchase.html")
         Catch ex As Exception
@@ -1413,7 +1413,7 @@ SaveAndRedraw:
         My.Settings.Save()
     End Sub
 
-    Sub ToggleButton1_Click(ByVal sender As System.Object, ByVal e As RibbonControlEventArgs) Handles AnalyzeToggle.Click
+    Sub AnalyzeToggle_Click(ByVal sender As System.Object, ByVal e As RibbonControlEventArgs) Handles AnalyzeToggle.Click
         AnalyzeToggle.Checked = True
         CompareToggle.Checked = False
 
@@ -1454,7 +1454,7 @@ SaveAndRedraw:
         Me.ResumeLayout()
     End Sub
 
-    Sub ToggleButton2_Click(ByVal sender As System.Object, ByVal e As RibbonControlEventArgs) Handles CompareToggle.Click
+    Sub CompareToggle_Click(ByVal sender As System.Object, ByVal e As RibbonControlEventArgs) Handles CompareToggle.Click
         AnalyzeToggle.Checked = False
         CompareToggle.Checked = True
 

@@ -43,7 +43,7 @@ Public Class PickFilesForm
         objApp = Nothing
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles SelectP1Button.Click
+    Private Sub SelectP1Button_Click(sender As Object, e As EventArgs) Handles SelectP1Button.Click
         'Code for package selection
 
         OpenFileDialog1.InitialDirectory = My.Settings.LastProjDir
@@ -141,9 +141,8 @@ Public Class PickFilesForm
 
                 Dim varMsg As Integer = MsgBox("The first file was modified at a later date than the second file.  PM considers the top-most file to be the earliest.  Would you like to re-order?", MsgBoxStyle.YesNo)
 
-                ' 6 is the Yes result of a Yes/No message box, so this block runs only when the
-                ' user agrees to re-order.
-                If varMsg = 6 Then
+                ' This block runs only when the user agrees to re-order.
+                If varMsg = vbYes Then
 
                     ' Rows cannot be moved directly, so row 0 is copied to a new third row and the
                     ' original is removed. The old second row becomes the top row, and the grid is
@@ -216,7 +215,7 @@ Public Class PickFilesForm
 
             Dim varMsg As Integer = MsgBox("Would you like to download project data now?", MsgBoxStyle.YesNo, "PM Alerts: Download Data?")
 
-            If varMsg = 6 Then
+            If varMsg = vbYes Then
 
                 GetCompClass.GetCompData()
 
