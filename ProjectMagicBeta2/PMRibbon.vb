@@ -59,9 +59,9 @@ Public Class PMRibbon
         Try
             Globals.Ribbons.PMRibbon.InitializePM()
         Catch ex As Exception
-            MsgBox("There was an error caused during Ribbon Load, while calling the ""Initialize PM"" subroutine." & Chr(13) & Chr(10) & _
-            "Some functionality may be compromised as a result." & Chr(13) & Chr(10) & _
-            "Please send a screenshot of the error message below to support@fabrikam.example" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & _
+            MsgBox("There was an error caused during Ribbon Load, while calling the ""Initialize PM"" subroutine." & vbCrLf & _
+            "Some functionality may be compromised as a result." & vbCrLf & _
+            "Please send a screenshot of the error message below to support@fabrikam.example" & vbCrLf & vbCrLf & _
             "Error Message: " & ex.Message, MsgBoxStyle.MsgBoxSetForeground)
         End Try
     End Sub
@@ -93,9 +93,9 @@ Public Class PMRibbon
             gr = TurboActivate.IsGenuine(30, 14, True, False)           ' <- grace period = 30 days, refresh interval = 14 days
             isActivated = gr = IsGenuineResult.Genuine OrElse gr = IsGenuineResult.GenuineFeaturesChanged OrElse gr = IsGenuineResult.InternetError
         Catch ex As Exception
-            MsgBox("There was an error caused by the ""Initialize PM"" routine, while checking Activation Status." & Chr(13) & Chr(10) & _
-                        "Some functionality may be compromised as a result." & Chr(13) & Chr(10) & _
-                        "Please send a screenshot of the error message below to support@fabrikam.example" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & _
+            MsgBox("There was an error caused by the ""Initialize PM"" routine, while checking Activation Status." & vbCrLf & _
+                        "Some functionality may be compromised as a result." & vbCrLf & _
+                        "Please send a screenshot of the error message below to support@fabrikam.example" & vbCrLf & vbCrLf & _
                         "Error Message: " & ex.Message, MsgBoxStyle.MsgBoxSetForeground)
         End Try
 
@@ -128,9 +128,9 @@ Public Class PMRibbon
         Try
             GetUserSettings()
         Catch ex As Exception
-            MsgBox("There was an error caused by the ""Initialize PM"" routine, while reading Excel settings." & Chr(13) & Chr(10) & _
-            "Some functionality may be compromised as a result." & Chr(13) & Chr(10) & _
-            "Please send a screenshot of the error message below to support@fabrikam.example" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & _
+            MsgBox("There was an error caused by the ""Initialize PM"" routine, while reading Excel settings." & vbCrLf & _
+            "Some functionality may be compromised as a result." & vbCrLf & _
+            "Please send a screenshot of the error message below to support@fabrikam.example" & vbCrLf & vbCrLf & _
             "Error Message: " & ex.Message, MsgBoxStyle.MsgBoxSetForeground)
         End Try
 
@@ -142,9 +142,9 @@ Public Class PMRibbon
             My.Settings.SaveResultsCheck = 0
             My.Settings.Save()
         Catch ex As Exception
-            MsgBox("There was an error caused by the ""Initialize PM"" routine, section 2." & Chr(13) & Chr(10) & _
-            "Some functionality may be compromised as a result." & Chr(13) & Chr(10) & _
-            "Please send a screenshot of the error message below to support@fabrikam.example" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & _
+            MsgBox("There was an error caused by the ""Initialize PM"" routine, section 2." & vbCrLf & _
+            "Some functionality may be compromised as a result." & vbCrLf & _
+            "Please send a screenshot of the error message below to support@fabrikam.example" & vbCrLf & vbCrLf & _
             "Error Message: " & ex.Message, MsgBoxStyle.MsgBoxSetForeground)
         End Try
 
@@ -227,9 +227,9 @@ Public Class PMRibbon
             oWS_Setup.EnableSelection = Microsoft.Office.Interop.Excel.XlEnableSelection.xlUnlockedCells
             oWB.Protect(Password:="011235813$", Structure:=True, Windows:=False)
         Catch ex As Exception
-            MsgBox("There was an error caused by the ""Initialize PM"" routine, while adding Data Validation." & Chr(13) & Chr(10) & _
-            "Some functionality may be compromised as a result." & Chr(13) & Chr(10) & _
-            "Please send a screenshot of the error message below to support@fabrikam.example" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & _
+            MsgBox("There was an error caused by the ""Initialize PM"" routine, while adding Data Validation." & vbCrLf & _
+            "Some functionality may be compromised as a result." & vbCrLf & _
+            "Please send a screenshot of the error message below to support@fabrikam.example" & vbCrLf & vbCrLf & _
             "Error Message: " & ex.Message, MsgBoxStyle.MsgBoxSetForeground)
         End Try
 
@@ -639,9 +639,9 @@ Public Class PMRibbon
         Try
             System.Diagnostics.Process.Start("http://www.fabrikam.example/support")
         Catch ex As Exception
-            MsgBox("There was an error while navigating to the PM help page. Please check internet connection." & Chr(13) & Chr(10) & _
-                  "Some functionality may be compromised as a result." & Chr(13) & Chr(10) & _
-                  "Please send a screenshot of the error message below to support@fabrikam.example" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & _
+            MsgBox("There was an error while navigating to the PM help page. Please check internet connection." & vbCrLf & _
+                  "Some functionality may be compromised as a result." & vbCrLf & _
+                  "Please send a screenshot of the error message below to support@fabrikam.example" & vbCrLf & vbCrLf & _
                   "Error Message: " & ex.Message, MsgBoxStyle.MsgBoxSetForeground)
         End Try
     End Sub
@@ -1270,9 +1270,9 @@ SaveAndRedraw:
         Try
             System.Diagnostics.Process.Start("http://www.fabrikam.example/store/purchase.html")
         Catch ex As Exception
-            MsgBox("There was an error while navigation to the ""PM Purchase"" webpage." & Chr(13) & Chr(10) & _
-                   "Please check your internet connection and problem persists, " & Chr(13) & Chr(10) & _
-                   "Please send a screenshot of the error message below to support@fabrikam.example" & Chr(13) & Chr(10) & Chr(13) & Chr(10) & _
+            MsgBox("There was an error while navigation to the ""PM Purchase"" webpage." & vbCrLf & _
+                   "Please check your internet connection and problem persists, " & vbCrLf & _
+                   "Please send a screenshot of the error message below to support@fabrikam.example" & vbCrLf & vbCrLf & _
                    "Error Message: " & ex.Message, MsgBoxStyle.MsgBoxSetForeground)
         End Try
     End Sub
