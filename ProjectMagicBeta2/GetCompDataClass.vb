@@ -57,7 +57,7 @@ Public Class GetCompDataClass
 
         Dim mppisopen1 As Boolean
         Dim mppisopen2 As Boolean
-        Dim mppisopen3 As Boolean
+        Dim MSPisOpen As Boolean
         Dim currentappN1 As String
         Dim currentappN2 As String
 
@@ -102,7 +102,7 @@ Public Class GetCompDataClass
         Dim startDate As DateTime = Now
 
 
-        '9. reload data prompt
+        'reload data prompt
         If My.Settings.p1DataLoaded = True Then
             Dim Response As Integer
             ' Answering No keeps project 1's rows and skips reading it again.
@@ -141,10 +141,10 @@ Public Class GetCompDataClass
             Else
                 mppisopen2 = False
             End If
-            mppisopen3 = True
+            MSPisOpen = True
         Catch
             msproj = CreateObject("MSProject.Application")
-            mppisopen3 = False
+            MSPisOpen = False
         End Try
 
         Visibility = msproj.Visible
@@ -1094,10 +1094,10 @@ skip1Dur1:
 
         Try
             ' Project was started by this routine, so it is quit.
-            If mppisopen3 = False Then
+            If MSPisOpen = False Then
                 msproj.Quit(MSProject.PjSaveType.pjPromptSave)
             Else
-                If mppisopen1 = False And mppisopen2 = False And mppisopen3 = False Then
+                If mppisopen1 = False And mppisopen2 = False And MSPisOpen = False Then
                     msproj.Quit(MSProject.PjSaveType.pjPromptSave)
                 Else
                     ' Each temp copy was closed in the loop above: only a copy still open is closed
@@ -1276,11 +1276,11 @@ skip1Dur1:
             If RuntimeControl = 2 Then
                 Dim objShell As IWshRuntimeLibrary.WshShell = CreateObject("WScript.Shell")
                 Dim msgresult As String
-                ' The popup closes by itself after 4 seconds. Type 64 shows the information icon.
+                ' The popup closes by itself after 4 seconds.
                 msgresult = objShell.Popup("Data Load Complete",
                         4,
                         "PM Alert: Data Retrieved",
-                        64)
+                        vbInformation)
                 objShell = Nothing
                 Exit Sub
             Else
@@ -1291,7 +1291,7 @@ skip1Dur1:
                 msgresult = objShell.Popup(MsgText,
                             4,
                             "PM Alert: Data Retrieved",
-                            64)
+                            vbInformation)
 
 
                 objShell = Nothing

@@ -39,7 +39,7 @@ Public Class mppMods
         Dim msproj As Microsoft.Office.Interop.MSProject.Application
         Dim currentapp As Microsoft.Office.Interop.MSProject.Project
         Dim mppisopen1 As Boolean
-        Dim mppisopen3 As Boolean
+        Dim MSPisOpen As Boolean
         Dim RowB As Integer = 5
         Dim LastRow As Integer
 
@@ -75,10 +75,10 @@ Public Class mppMods
             'GetObject will return an error if MSP is not open.
             msproj = GetObject(, "MSProject.Application")
             mppisopen1 = (msproj.ActiveProject.Name & ".mpp" = My.Settings.Proj1_FileName)
-            mppisopen3 = True
+            MSPisOpen = True
         Catch
             msproj = CreateObject("MSProject.Application")
-            mppisopen3 = False
+            MSPisOpen = False
         End Try
 
         msproj.DisplayScheduleMessages = False
@@ -242,7 +242,7 @@ Public Class mppMods
         End Try
 
         msproj.FileClose(MSProject.PjSaveType.pjDoNotSave)
-        If mppisopen3 = False Then
+        If MSPisOpen = False Then
             msproj.Quit(MSProject.PjSaveType.pjPromptSave)
         Else
             ' Reopens the user's file if it was open, with Project's alerts and display back on.
@@ -307,7 +307,7 @@ Public Class mppMods
                 MsgText = "Data Load Complete, Download Time = " & RunTimeL & " seconds"
             End If
             Dim objShell As IWshRuntimeLibrary.WshShell = CreateObject("WScript.Shell")
-            objShell.Popup(MsgText, 4, "PM Alert: Data Retrieved", 64)
+            objShell.Popup(MsgText, 4, "PM Alert: Data Retrieved", vbInformation)
             objShell = Nothing
         Catch ex As Exception
             MsgBox("There was an error caused by the ""Get Single File Data"" subroutine." & vbCrLf & "Some functionality may be compromised as a result." & vbCrLf & "Please send a screenshot of the error message below to support@helpdesk.example" & vbCrLf & vbCrLf & "Error Message: " & ex.Message, vbMsgBoxSetForeground)
