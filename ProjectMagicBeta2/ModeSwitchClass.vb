@@ -543,24 +543,24 @@ Public Class ModeSwitchClass
         Dim xlVersion As Double
         xlVersion = appXL.Version
         Dim wbCurrWbk As Workbook = appXL.ActiveWorkbook
-        Dim sht13 As Worksheet = CType(wbCurrWbk.Sheets("Setup"), Excel.Worksheet)
-        sht13.Unprotect("PLACEHOLDER_PASSWORD")
-        sht13.Select()
+        Dim shtSetup As Worksheet = CType(wbCurrWbk.Sheets("Setup"), Excel.Worksheet)
+        shtSetup.Unprotect("PLACEHOLDER_PASSWORD")
+        shtSetup.Select()
 
 
         'Unhide "Compare Tests" columns
         Try
-            rg1 = sht13.Rows(7)
+            rg1 = shtSetup.Rows(7)
             rg1.EntireRow.Hidden = False
 
             'Clear titles
-            sht13("S23:U31").ClearContents()
-            sht13("R21").Value = "Quick Comparison Overview"
-            sht13("U23").Value = "Trend"
-            sht13("U19").Value = "Compare"
+            shtSetup("S23:U31").ClearContents()
+            shtSetup("R21").Value = "Quick Comparison Overview"
+            shtSetup("U23").Value = "Trend"
+            shtSetup("U19").Value = "Compare"
             ' This removes the data bars that ToSingle put in U24:U31 before the Trend column is
             ' reused.
-            sht13("U24:U31").FormatConditions.Delete()
+            shtSetup("U24:U31").FormatConditions.Delete()
         Catch errMsg As Exception
             MsgBox("There was an error caused by the ""To Compare"" subroutine, section 1." + vbCrLf + _
                    "Some functionality may be compromised as a result." + vbCrLf + _
@@ -572,109 +572,109 @@ Public Class ModeSwitchClass
             For j = 23 To 31
                 ' This undoes the S:T merge made by ToSingle, so P1 and P2 can hold separate
                 ' results.
-                sht13("S" & j & ":T" & j).MergeCells = False
-                sht13("S" & j & ":T" & j).Borders(XlBordersIndex.xlInsideVertical).LineStyle = XlLineStyle.xlContinuous
-                sht13("S" & j & ":T" & j).Borders(XlBordersIndex.xlInsideVertical).ThemeColor = 1
+                shtSetup("S" & j & ":T" & j).MergeCells = False
+                shtSetup("S" & j & ":T" & j).Borders(XlBordersIndex.xlInsideVertical).LineStyle = XlLineStyle.xlContinuous
+                shtSetup("S" & j & ":T" & j).Borders(XlBordersIndex.xlInsideVertical).ThemeColor = 1
 
                 ' Copying S onto T carries S's formatting across. The T value is then overwritten
                 ' in the Select Case below.
-                sht13("S" & j).Copy(sht13("T" & j))
+                shtSetup("S" & j).Copy(shtSetup("T" & j))
 
                 Select Case j
                     Case 23
-                        sht13("R23").Value = "Compare Tests"
-                        sht13("S23").Value = "P1"
-                        sht13("T23").Value = "P2"
+                        shtSetup("R23").Value = "Compare Tests"
+                        shtSetup("S23").Value = "P1"
+                        shtSetup("T23").Value = "P2"
                     Case 24
-                        sht13("R" & j).Value = " Total Duration"
+                        shtSetup("R" & j).Value = " Total Duration"
                         ' This is an array formula: it takes the earliest start and latest finish
                         ' among non-external rows that have an ID. It then counts working days
                         ' between them, skipping the imported holidays. For example, a Monday
                         ' start and a Friday finish the following week give 10. On any error, the
                         ' value from Compare!E6 (F6 for P2) is shown instead.
-                        sht13("S" & j).FormulaArray = "=iferror(NETWORKDAYS(MIN(IF(Proj1_ExtTask=FALSE,IF(Proj1_UniqID<>""""," & _
+                        shtSetup("S" & j).FormulaArray = "=iferror(NETWORKDAYS(MIN(IF(Proj1_ExtTask=FALSE,IF(Proj1_UniqID<>""""," & _
                                                       "Proj1_Start))),MAX(IF(Proj1_ExtTask=FALSE,Proj1_Fin))," & _
                                                       "Calendar1_HolidaysImported),Compare!E6)"
-                        sht13("T" & j).FormulaArray = "=iferror(NETWORKDAYS(MIN(IF(Proj2_ExtTask=FALSE," & _
+                        shtSetup("T" & j).FormulaArray = "=iferror(NETWORKDAYS(MIN(IF(Proj2_ExtTask=FALSE," & _
                                                       "IF(Proj2_UniqID<>""""," & _
                                                       "Proj2_Start))),MAX(IF(Proj2_ExtTask=FALSE,Proj2_Fin))," & _
                                                       "Calendar2_HolidaysImported),Compare!F6)"
 
                     Case 25
-                        sht13("R" & j).Value = " Total Tasks"
+                        shtSetup("R" & j).Value = " Total Tasks"
                         ' An empty ID column gives 0. With Controls_IgnoreExtTest = 1, only rows
                         ' whose ExtTask is FALSE are counted. Otherwise the "<>0" criterion lets
                         ' external tasks count too.
-                        sht13("S" & j).Formula = "=IF(COUNTA(Proj1_UniqID)=0,0," & _
+                        shtSetup("S" & j).Formula = "=IF(COUNTA(Proj1_UniqID)=0,0," & _
                         "COUNTIFS(Proj1_ExtTask,IF(Controls_IgnoreExtTest=1,""FALSE"",""<>0"")))"
-                        sht13("T" & j).Formula = "=IF(COUNTA(Proj2_UniqID)=0,0," & _
+                        shtSetup("T" & j).Formula = "=IF(COUNTA(Proj2_UniqID)=0,0," & _
                         "COUNTIFS(Proj2_ExtTask,IF(Controls_IgnoreExtTest=1,""FALSE"",""<>0"")))"
 
                     Case 26
-                        sht13("R" & j).Value = " # w/o Resources"
+                        shtSetup("R" & j).Value = " # w/o Resources"
                         ' If the Resources column is completely empty, every task is counted as
                         ' having no resources.
-                        sht13("S" & j).Formula = "=IF(COUNTA(Proj1_UniqID)=0,0,IF(COUNTA(Proj1_Resources)=0," & _
+                        shtSetup("S" & j).Formula = "=IF(COUNTA(Proj1_UniqID)=0,0,IF(COUNTA(Proj1_Resources)=0," & _
                         "COUNTIFS(Proj1_ExtTask,IF(Controls_IgnoreExtTest=1,""FALSE"",""<>0""))," & _
                         "(COUNTIFS(proj1_dur,"">0"",Proj1_ExtTask,IF(Controls_IgnoreExtTest=1,""FALSE"",""<>0"")," & _
                         "proj1_summary,""FALSE""))))"
-                        sht13("T" & j).Formula = "=IF(COUNTA(Proj2_UniqID)=0,0,IF(COUNTA(Proj2_Resources)=0," & _
+                        shtSetup("T" & j).Formula = "=IF(COUNTA(Proj2_UniqID)=0,0,IF(COUNTA(Proj2_Resources)=0," & _
                         "COUNTIFS(Proj2_ExtTask,IF(Controls_IgnoreExtTest=1,""FALSE"",""<>0""))," & _
                         "(COUNTIFS(proj2_dur,"">0"",Proj2_ExtTask,IF(Controls_IgnoreExtTest=1,""FALSE"",""<>0"")," & _
                         "proj2_summary,""FALSE""))))"
 
                     Case 27
-                        sht13("R" & j).Value = " # w/o Pred's/Succ's"
+                        shtSetup("R" & j).Value = " # w/o Pred's/Succ's"
                         ' Each blank test adds 1, so a task with neither successors nor
                         ' predecessors counts 2 and one missing only one counts 1. SEARCH for an
                         ' empty string matches every cell, so when Controls_IgnoreExtTest is not 1
                         ' the external-task factor is 1 for every row.
-                        sht13("S" & j).Formula = "=SUMPRODUCT(((proj1_succs="""")+(proj1_preds=""""))" & _
+                        shtSetup("S" & j).Formula = "=SUMPRODUCT(((proj1_succs="""")+(proj1_preds=""""))" & _
                             "*(proj1_dur>0)*(ISNUMBER(SEARCH(IF(Controls_IgnoreExtTest=1,""FALSE"","""")," & _
                             "Proj1_ExtTask)))*(ISNUMBER(SEARCH(""FALSE"",proj1_summary))))"
-                        sht13("T" & j).Formula = "=SUMPRODUCT(((proj2_succs="""")+(proj2_preds=""""))" & _
+                        shtSetup("T" & j).Formula = "=SUMPRODUCT(((proj2_succs="""")+(proj2_preds=""""))" & _
                             "*(proj2_dur>0)*(ISNUMBER(SEARCH(IF(Controls_IgnoreExtTest=1,""FALSE"","""")," & _
                             "Proj2_ExtTask)))*(ISNUMBER(SEARCH(""FALSE"",proj2_summary))))"
 
                     Case 28
-                        sht13("R" & j).Value = " With Lead"
+                        shtSetup("R" & j).Value = " With Lead"
                         ' A "-" anywhere in the predecessor text marks a lead. Only non-summary
                         ' rows with positive duration are counted. An error leaves the cell blank.
-                        sht13("S" & j).Formula = "=IFERROR(COUNTIFS(proj1_summary,FALSE,proj1_dur,"">0"",Proj1_ExtTask," & _
+                        shtSetup("S" & j).Formula = "=IFERROR(COUNTIFS(proj1_summary,FALSE,proj1_dur,"">0"",Proj1_ExtTask," & _
                         "IF(Controls_IgnoreExtTest=1,""FALSE"",""<>0"")" & _
                         ",proj1_preds,""*-*""),"""")"
-                        sht13("T" & j).Formula = "=IFERROR(COUNTIFS(proj2_summary,FALSE,proj2_dur,"">0"",Proj2_ExtTask," & _
+                        shtSetup("T" & j).Formula = "=IFERROR(COUNTIFS(proj2_summary,FALSE,proj2_dur,"">0"",Proj2_ExtTask," & _
                         "IF(Controls_IgnoreExtTest=1,""FALSE"",""<>0"")" & _
                         ",proj2_preds,""*-*""),"""")"
 
                     Case 29
-                        sht13("R" & j).Value = " With Lag"
+                        shtSetup("R" & j).Value = " With Lag"
                         ' A "+" anywhere in the predecessor text marks a lag. The same row filters
                         ' as the lead test apply.
-                        sht13("S" & j).Formula = "=IFERROR(COUNTIFS(proj1_summary,FALSE,proj1_dur,"">0""," & _
+                        shtSetup("S" & j).Formula = "=IFERROR(COUNTIFS(proj1_summary,FALSE,proj1_dur,"">0""," & _
                          "Proj1_ExtTask,IF(Controls_IgnoreExtTest=1,""FALSE"",""<>0"")" & _
                          ",proj1_preds,""*+*""),"""")"
-                        sht13("T" & j).Formula = "=IFERROR(COUNTIFS(Proj2_summary,FALSE,Proj2_dur,"">0""," & _
+                        shtSetup("T" & j).Formula = "=IFERROR(COUNTIFS(Proj2_summary,FALSE,Proj2_dur,"">0""," & _
                          "Proj2_ExtTask,IF(Controls_IgnoreExtTest=1,""FALSE"",""<>0"")" & _
                          ",Proj2_preds,""*+*""),"""")"
 
                     Case 30
-                        sht13("R" & j).Value = " Duplicates"
+                        shtSetup("R" & j).Value = " Duplicates"
                         ' Each name's COUNTIFS result is summed and then COUNTA is subtracted, so
                         ' unique names add nothing. For example, names A, A and B give 2+2+1-3 =
                         ' 2, and three copies of one name give 9-3 = 6. Blank names are excluded
                         ' by the "<>" criterion. IFERROR shows "None".
-                        sht13("S" & j).Formula = "=IFERROR(SUMPRODUCT((COUNTIFS(proj1_names,proj1_names,proj1_names,""<>""&"""")))" & _
+                        shtSetup("S" & j).Formula = "=IFERROR(SUMPRODUCT((COUNTIFS(proj1_names,proj1_names,proj1_names,""<>""&"""")))" & _
                         "-COUNTA(proj1_names),""None"")"
-                        sht13("T" & j).Formula = "=IFERROR(SUMPRODUCT((COUNTIFS(proj2_names,proj2_names,proj2_names,""<>""&"""")))" & _
+                        shtSetup("T" & j).Formula = "=IFERROR(SUMPRODUCT((COUNTIFS(proj2_names,proj2_names,proj2_names,""<>""&"""")))" & _
                         "-COUNTA(proj2_names),""None"")"
 
                     Case 31
-                        sht13("R" & j).Value = " With SNETs"
-                        sht13("S" & j).Formula = "=SUMPRODUCT((--(Proj1_UniqID<>""""))*(proj1_dur>0)*" & _
+                        shtSetup("R" & j).Value = " With SNETs"
+                        shtSetup("S" & j).Formula = "=SUMPRODUCT((--(Proj1_UniqID<>""""))*(proj1_dur>0)*" & _
                             "(ISNUMBER(SEARCH(IF(Controls_IgnoreExtTest=1,""FALSE"","""")," & _
                             "Proj1_ExtTask)))*(proj1_constrainttype=4)*(ISNUMBER(SEARCH(""FALSE"",proj1_summary))))"
-                        sht13("T" & j).Formula = "=SUMPRODUCT((--(Proj2_UniqID<>""""))*(proj2_dur>0)*" & _
+                        shtSetup("T" & j).Formula = "=SUMPRODUCT((--(Proj2_UniqID<>""""))*(proj2_dur>0)*" & _
                             "(ISNUMBER(SEARCH(IF(Controls_IgnoreExtTest=1,""FALSE"","""")," & _
                             "Proj2_ExtTask)))*(proj2_constrainttype=4)*(ISNUMBER(SEARCH(""FALSE"",proj2_summary))))"
                 End Select
@@ -695,18 +695,18 @@ Public Class ModeSwitchClass
             If xlVersion >= 14 Then
                 'Sparklines for Excel 2010
                 For j = 24 To 31
-                    sht13("U" & j).SparklineGroups.Add(XlSparkType.xlSparkLine, "S" & j & ":T" & j)
+                    shtSetup("U" & j).SparklineGroups.Add(XlSparkType.xlSparkLine, "S" & j & ":T" & j)
                     ' ToSingle clears the sparkline groups in U24:U31, so index 1 is the group
                     ' just added when switching from single mode.
-                    sht13("U" & j).SparklineGroups(1).SeriesColor.ThemeColor = 9
-                    sht13("U" & j).SparklineGroups(1).Points.Markers.Visible = True
-                    sht13("U" & j).SparklineGroups(1).Points.Markers.Color.ThemeColor = 10
+                    shtSetup("U" & j).SparklineGroups(1).SeriesColor.ThemeColor = 9
+                    shtSetup("U" & j).SparklineGroups(1).Points.Markers.Visible = True
+                    shtSetup("U" & j).SparklineGroups(1).Points.Markers.Color.ThemeColor = 10
                 Next j
             Else
                 For j = 24 To 31
-                    rg1 = sht13("S" & j & ":T" & j)
-                    rg2 = sht13("U" & j)
-                    ch1 = sht13.Shapes.AddChart().Chart
+                    rg1 = shtSetup("S" & j & ":T" & j)
+                    rg2 = shtSetup("U" & j)
+                    ch1 = shtSetup.Shapes.AddChart().Chart
 
                     ax1 = ch1.Axes(Excel.XlAxisType.xlValue, Excel.XlAxisGroup.xlPrimary)
 
@@ -778,16 +778,16 @@ Public Class ModeSwitchClass
         End Try
 
         Try
-            sht13("S23:T31").HorizontalAlignment = XlHAlign.xlHAlignCenter
+            shtSetup("S23:T31").HorizontalAlignment = XlHAlign.xlHAlignCenter
             ' Recalculating fills the new formulas before the sheet is protected again.
-            sht13.Calculate()
+            shtSetup.Calculate()
 
-            sht13.Select()
-            sht13("A1").Select()
+            shtSetup.Select()
+            shtSetup("A1").Select()
             ' Sheet protection and the alert, event and screen updating settings are restored only
             ' in this section. An earlier failure inside this Try leaves them off.
-            sht13.Protect("PLACEHOLDER_PASSWORD", UserInterfaceOnly:=True)
-            sht13.EnableSelection = XlEnableSelection.xlUnlockedCells
+            shtSetup.Protect("PLACEHOLDER_PASSWORD", UserInterfaceOnly:=True)
+            shtSetup.EnableSelection = XlEnableSelection.xlUnlockedCells
             'set screenupdating and disableevents back to true
             appXL.DisplayAlerts = True
             appXL.EnableEvents = True
@@ -810,7 +810,7 @@ Public Class ModeSwitchClass
         End Try
 
         rg1 = Nothing
-        sht13 = Nothing
+        shtSetup = Nothing
         wbCurrWbk = Nothing
         appXL = Nothing
 
@@ -822,33 +822,33 @@ Public Class ModeSwitchClass
         appXL.EnableEvents = False
         appXL.DisplayAlerts = False
         Dim rg1 As Range
-        Dim sht13 As Worksheet
+        Dim shtSetup As Worksheet
         Dim wbCurrWbk As Workbook = appXL.ActiveWorkbook
 
         Dim databar1 As Databar
         Dim FormatColor1, FormatColor2 As FormatColor
 
-        sht13 = CType(wbCurrWbk.Sheets("Setup"), Excel.Worksheet)
+        shtSetup = CType(wbCurrWbk.Sheets("Setup"), Excel.Worksheet)
         appXL.EnableEvents = False
-        sht13.Unprotect("PLACEHOLDER_PASSWORD")
-        sht13.Select()
+        shtSetup.Unprotect("PLACEHOLDER_PASSWORD")
+        shtSetup.Select()
 
         'Hide "Compare Tests" columns
         Try
-            rg1 = sht13.Rows(7)
+            rg1 = shtSetup.Rows(7)
             ' Row 7 is hidden in single mode. ToCompare shows it again.
             rg1.EntireRow.Hidden = True
             ' Old rules and sparklines are removed first, so the data bars added below do not
             ' stack up on repeated switches.
-            sht13("U24:U31").FormatConditions.Delete()
-            sht13("U24:U31").SparklineGroups.Clear()
-            sht13("R21").Value = "Quick Analysis Overview"
-            sht13("U19").Value = "Single"
+            shtSetup("U24:U31").FormatConditions.Delete()
+            shtSetup("U24:U31").SparklineGroups.Clear()
+            shtSetup("R21").Value = "Quick Analysis Overview"
+            shtSetup("U19").Value = "Single"
 
-            sht13("U24:U31").SparklineGroups.Clear()
+            shtSetup("U24:U31").SparklineGroups.Clear()
 
             'Clear titles
-            sht13("S23:U31").ClearContents()
+            shtSetup("S23:U31").ClearContents()
         Catch errMsg As Exception
             MsgBox("There was an error caused by the ""To Single"" subroutine, section 1." + vbCrLf + _
                    "Some functionality may be compromised as a result." + vbCrLf + _
@@ -860,70 +860,70 @@ Public Class ModeSwitchClass
             For i = 23 To 31
                 Select Case i
                     Case 23
-                        sht13("R23").Value = "Analysis Tests"
-                        sht13("S23").Value = "Results"
-                        sht13("U23").Value = "Chart if Applicable"
+                        shtSetup("R23").Value = "Analysis Tests"
+                        shtSetup("S23").Value = "Results"
+                        shtSetup("U23").Value = "Chart if Applicable"
                     Case 24
-                        sht13("R" & i).Value = " Baseline Set?"
+                        shtSetup("R" & i).Value = " Baseline Set?"
                         ' The result is blank when no task IDs are numeric. Otherwise "Set" is
                         ' shown once any baseline start is not "NA".
-                        sht13("S" & i).Formula = "=IF(COUNT(Proj1_UniqID)=0,"""",IF(COUNTIF(Proj1_BStart,""<>NA"")>0,""Set"",""Not Set""))"
+                        shtSetup("S" & i).Formula = "=IF(COUNT(Proj1_UniqID)=0,"""",IF(COUNTIF(Proj1_BStart,""<>NA"")>0,""Set"",""Not Set""))"
                     Case 25
-                        sht13("R" & i).Value = " Status Date Set?"
+                        shtSetup("R" & i).Value = " Status Date Set?"
                         ' The text "Not Set" and a non-positive date both read as "Not Set".
-                        sht13("S" & i).Formula = "=IF(COUNTA(Proj1_UniqID)=0,"""",IF(proj1_data_statusdate=""Not Set"",""Not Set"",IF(proj1_data_statusdate>0,""Set"",""Not Set"")))"
+                        shtSetup("S" & i).Formula = "=IF(COUNTA(Proj1_UniqID)=0,"""",IF(proj1_data_statusdate=""Not Set"",""Not Set"",IF(proj1_data_statusdate>0,""Set"",""Not Set"")))"
                     Case 26
-                        sht13("R" & i).Value = " Activities"
-                        sht13("S" & i).Formula = "=IF(COUNT(Proj1_UniqID)=0,"""",COUNTIFS(proj1_dur,"">0"",proj1_summary," & _
+                        shtSetup("R" & i).Value = " Activities"
+                        shtSetup("S" & i).Formula = "=IF(COUNT(Proj1_UniqID)=0,"""",COUNTIFS(proj1_dur,"">0"",proj1_summary," & _
                         """FALSE"",proj1_pctcomplete,""<100""))"
                         ' This gives 1 whenever there are activities, so U26 always shows a full
                         ' bar. It is an error when S26 is blank or 0.
-                        sht13("U" & i).Value = "=S26/S26"
+                        shtSetup("U" & i).Value = "=S26/S26"
 
                     Case 27
-                        sht13("R" & i).Value = " Near Critical"
+                        shtSetup("R" & i).Value = " Near Critical"
                         ' Near critical means total slack at or below setup_NearCritical. Only
                         ' unfinished, non-summary rows with positive duration are counted.
-                        sht13("S" & i).Formula = "=IF(COUNT(Proj1_UniqID)=0,"""",COUNTIFS(proj1_dur,"">0"",Proj1_ExtTask,IF(Controls_IgnoreExtTest=1,""FALSE"",""<>0"")," & _
+                        shtSetup("S" & i).Formula = "=IF(COUNT(Proj1_UniqID)=0,"""",COUNTIFS(proj1_dur,"">0"",Proj1_ExtTask,IF(Controls_IgnoreExtTest=1,""FALSE"",""<>0"")," & _
                         "proj1_summary,""FALSE"",proj1_totalslack,""<=""&(setup_NearCritical),proj1_pctcomplete,""<100""))"
                         ' This is the near-critical share of activities. For example, 10 of 40
                         ' gives 0.25.
-                        sht13("U" & i).Formula = "=S27/S26"
+                        shtSetup("U" & i).Formula = "=S27/S26"
 
                     Case 28
-                        sht13("R" & i).Value = " Critical"
+                        shtSetup("R" & i).Value = " Critical"
                         ' Critical means total slack of exactly 0, with the same row filters as
                         ' the near-critical test.
-                        sht13("S" & i).Formula = "=IF(COUNT(Proj1_UniqID)=0,"""",COUNTIFS(proj1_dur,"">0"",Proj1_ExtTask,IF(Controls_IgnoreExtTest=1,""FALSE"",""<>0"")" & _
+                        shtSetup("S" & i).Formula = "=IF(COUNT(Proj1_UniqID)=0,"""",COUNTIFS(proj1_dur,"">0"",Proj1_ExtTask,IF(Controls_IgnoreExtTest=1,""FALSE"",""<>0"")" & _
                         ",proj1_summary,""FALSE"",proj1_totalslack,0,proj1_pctcomplete,""<100""))"
-                        sht13("U" & i).Formula = "=S28/S26"
+                        shtSetup("U" & i).Formula = "=S28/S26"
 
                     Case 29
                         ' The label's total drops by one for each DCMA result marked "N/A". For
                         ' example, 3 N/A results give "(of 11)".
-                        sht13("R" & i).Formula = "=IF(COUNT(Proj1_UniqID)=0,"" DCMA Correct (of 14)"","" DCMA Correct (of ""&14-COUNTIF(DCMA_Results,""N/A"")&"")"")"
+                        shtSetup("R" & i).Formula = "=IF(COUNT(Proj1_UniqID)=0,"" DCMA Correct (of 14)"","" DCMA Correct (of ""&14-COUNTIF(DCMA_Results,""N/A"")&"")"")"
                         ' "Analyze 1st" is shown until Diag_RunTime is filled. Both clear routines
                         ' empty it, so this text returns after a clear.
-                        sht13("S" & i).Formula = "=IF(COUNTA(Proj1_UniqID)=0,"""",IF(Diag_RunTime="""",""Analyze 1st"",COUNTIF(DCMA_Count,1)))"
-                        sht13("U" & i).Formula = "=S29/(14-COUNTIF(DCMA_Results,""N/A""))"
+                        shtSetup("S" & i).Formula = "=IF(COUNTA(Proj1_UniqID)=0,"""",IF(Diag_RunTime="""",""Analyze 1st"",COUNTIF(DCMA_Count,1)))"
+                        shtSetup("U" & i).Formula = "=S29/(14-COUNTIF(DCMA_Results,""N/A""))"
 
                     Case 30
-                        sht13("R" & i).Value = " Std Set Correct (of 15)"
-                        sht13("S" & i).Formula = "=IF(COUNT(Proj1_UniqID)=0,"""",IF(Diag_RunTime="""",""Analyze 1st"",COUNTIF(StandardSetContigCount,1)))"
-                        sht13("U" & i).Formula = "=S30/15"
+                        shtSetup("R" & i).Value = " Std Set Correct (of 15)"
+                        shtSetup("S" & i).Formula = "=IF(COUNT(Proj1_UniqID)=0,"""",IF(Diag_RunTime="""",""Analyze 1st"",COUNTIF(StandardSetContigCount,1)))"
+                        shtSetup("U" & i).Formula = "=S30/15"
 
                     Case 31
                         ' For example, 5 N/A results give "(of 65)". A result of 52 then makes U31
                         ' 0.8.
-                        sht13("R" & i).Formula = "=IF(COUNT(Proj1_UniqID)=0,"" All Correct (of 70)"","" All Correct (of ""&70-COUNTIF(DCMA_Results,""N/A"")&"")"")"
-                        sht13("S" & i).Formula = "=IF(COUNT(Proj1_UniqID)=0,"""",IF(Diag_RunTime="""",""Analyze 1st"",COUNTIF(AllTest_Count,"">=0"")))"
-                        sht13("U" & i).Formula = "=S31/(70-COUNTIF(DCMA_Results,""N/A""))"
+                        shtSetup("R" & i).Formula = "=IF(COUNT(Proj1_UniqID)=0,"" All Correct (of 70)"","" All Correct (of ""&70-COUNTIF(DCMA_Results,""N/A"")&"")"")"
+                        shtSetup("S" & i).Formula = "=IF(COUNT(Proj1_UniqID)=0,"""",IF(Diag_RunTime="""",""Analyze 1st"",COUNTIF(AllTest_Count,"">=0"")))"
+                        shtSetup("U" & i).Formula = "=S31/(70-COUNTIF(DCMA_Results,""N/A""))"
 
                 End Select
                 ' The merge keeps only the upper-left value. T was cleared above, so no content is
                 ' lost, and DisplayAlerts is off, so Excel does not prompt. ToCompare unmerges S:T
                 ' again to give each project its own column.
-                sht13("S" & i & ":T" & i).MergeCells = True
+                shtSetup("S" & i & ":T" & i).MergeCells = True
             Next i
         Catch errMsg As Exception
             MsgBox("There was an error caused by the ""To Single"" subroutine, section 2." + vbCrLf + _
@@ -933,7 +933,7 @@ Public Class ModeSwitchClass
         End Try
 
         Try
-            sht13("S23:T31").HorizontalAlignment = XlHAlign.xlHAlignCenter
+            shtSetup("S23:T31").HorizontalAlignment = XlHAlign.xlHAlignCenter
         Catch errMsg As Exception
             MsgBox("There was an error caused by the ""To Single"" subroutine, section 3." + vbCrLf + _
                    "Some functionality may be compromised as a result." + vbCrLf + _
@@ -942,7 +942,7 @@ Public Class ModeSwitchClass
         End Try
 
         Try
-            rg1 = sht13("U26:U28")
+            rg1 = shtSetup("U26:U28")
             ' The bars in U26:U28 use automatic minimum and maximum, so they are scaled against
             ' each other. U26 is always 1 when there are activities.
             databar1 = CType(rg1.FormatConditions.AddDatabar(), Excel.Databar)
@@ -979,7 +979,7 @@ Public Class ModeSwitchClass
         Try
             For i = 29 To 31
 
-                rg1 = sht13("U" & i)
+                rg1 = shtSetup("U" & i)
                 databar1 = CType(rg1.FormatConditions.AddDatabar(), Excel.Databar)
                 FormatColor1 = CType(databar1.BarColor, Excel.FormatColor)
                 FormatColor2 = CType(databar1.AxisColor, Excel.FormatColor)
@@ -1013,11 +1013,11 @@ Public Class ModeSwitchClass
             FormatColor1 = Nothing
             FormatColor2 = Nothing
             ' Recalculating fills the new formulas and data bars before protection is restored.
-            sht13.Calculate()
-            sht13("A1").Select()
+            shtSetup.Calculate()
+            shtSetup("A1").Select()
 
-            sht13.Protect("PLACEHOLDER_PASSWORD", UserInterfaceOnly:=True)
-            sht13.EnableSelection = XlEnableSelection.xlUnlockedCells
+            shtSetup.Protect("PLACEHOLDER_PASSWORD", UserInterfaceOnly:=True)
+            shtSetup.EnableSelection = XlEnableSelection.xlUnlockedCells
 
             appXL.DisplayAlerts = True
             appXL.EnableEvents = True
@@ -1026,7 +1026,7 @@ Public Class ModeSwitchClass
             appXL.ScreenUpdating = True
 
             rg1 = Nothing
-            sht13 = Nothing
+            shtSetup = Nothing
             wbCurrWbk = Nothing
             appXL = Nothing
 
