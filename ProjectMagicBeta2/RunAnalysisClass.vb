@@ -360,8 +360,8 @@ Public Class RunAnalysisClass
         Dim LastRow As Integer = xlSheet_p1Data.Range("B" & xlapp.Rows.Count).End(Excel.XlDirection.xlUp).Row
         Dim P1UserSelectorData As String = Trim(xlSheet_p1Data.Range("DR5").Value2)
 
-        Dim pFFLinkcount As Integer = xlSheet_pDiag.Range("DR5:DR" & CType(LastRow, String)).Count
-        Dim pFFLinkcountif As Integer = xlapp.WorksheetFunction.CountIf(xlSheet_p1Data.Range("DR5:DR" & CType(LastRow, String)), P1UserSelectorData)
+        Dim pFFLinkcount As Integer = xlSheet_pDiag.Range("DR5:DR" & LastRow).Count
+        Dim pFFLinkcountif As Integer = xlapp.WorksheetFunction.CountIf(xlSheet_p1Data.Range("DR5:DR" & LastRow), P1UserSelectorData)
 
         ' Gives "Yes" when not every cell in DR5:DR<LastRow> equals the trimmed DR5 value. For a
         ' LastRow of 104 the range holds 100 cells.
@@ -647,11 +647,11 @@ Public Class RunAnalysisClass
             xlSheet_p2Data.Range("DT5").Formula = "=IFERROR(IF(AND(DH5<>INDEX(Proj1_UniqIDSuccs,MATCH(C5,Proj1_UniqID,0)),G5>0,O5=FALSE),""Y"",""N""),""N"")"
             Dim LastRowRng = CInt(xlSheet_p2Data.Range("C" & xlapp.Rows.Count).End(Excel.XlDirection.xlUp).Row())
             Dim rng1 As Excel.Range = xlSheet_p2Data.Range("DS5:DT5")
-            Dim rng2 As Excel.Range = xlSheet_p2Data.Range("DS5:DT" & CInt(LastRowRng))
+            Dim rng2 As Excel.Range = xlSheet_p2Data.Range("DS5:DT" & LastRowRng)
             rng1.AutoFill(rng2, Excel.XlAutoFillType.xlFillDefault)
-            xlSheet_p2Data.Range("DS5:DT" & CInt(LastRowRng)).Calculate()
-            Dim CountPredChange As Integer = CInt(xlapp.WorksheetFunction.CountIf(xlSheet_p2Data.Range("DS5:DS" & CInt(LastRowRng)), "Y"))
-            Dim CountSuccChange As Integer = CInt(xlapp.WorksheetFunction.CountIf(xlSheet_p2Data.Range("DT5:DT" & CInt(LastRowRng)), "Y"))
+            xlSheet_p2Data.Range("DS5:DT" & LastRowRng).Calculate()
+            Dim CountPredChange As Integer = CInt(xlapp.WorksheetFunction.CountIf(xlSheet_p2Data.Range("DS5:DS" & LastRowRng), "Y"))
+            Dim CountSuccChange As Integer = CInt(xlapp.WorksheetFunction.CountIf(xlSheet_p2Data.Range("DT5:DT" & LastRowRng), "Y"))
 
             xlSheet_Compare.Range("Compare_ChangedPreds").Value2 = CountPredChange
             xlSheet_Compare.Range("Compare_ChangedSuccs").Value2 = CountSuccChange

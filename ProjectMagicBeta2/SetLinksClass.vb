@@ -9,7 +9,6 @@ Public Class SetLinksClass
         Dim ExlCompare As Excel.Worksheet = CType(exlActWBKSetLinks.Sheets("Compare"), Excel.Worksheet)
 
         Dim shp As Excel.Shape
-        Dim shps As Excel.Shapes
         Dim L As Single
         Dim T As Single
         Dim W As Single
@@ -33,9 +32,6 @@ Public Class SetLinksClass
         shp = ExlCompare.Shapes.AddPicture(picFile, Microsoft.Office.Core.MsoTriState.msoFalse, Microsoft.Office.Core.MsoTriState.msoFalse, L, T, W, H)
         shp.Name = "Picture 7"
 
-        'shape collection
-        shps = ExlCompare.Shapes
-
         'run thru the shapes
         For Each shp In ExlCompare.Shapes
             'make sure it is a picture, then do it 
@@ -50,7 +46,6 @@ Public Class SetLinksClass
         Next
 
         'clean up
-        shps = Nothing
         shp = Nothing
         ExlCompare = Nothing
         exlActWBKSetLinks = Nothing
