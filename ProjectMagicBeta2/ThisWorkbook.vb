@@ -18,15 +18,15 @@ Partial Public Class ThisWorkbook
         ' Holds the exact Match row of the sheet name in column A of IF UOM; no match raises an
         ' error.
         Dim IF_rowIndex As String
-        Dim west_row As String
-        Dim west_column As Integer
-        Dim west_location As String
+        Dim IF_header As String
+        Dim IF_columnIndex As Integer
+        Dim IF_cell As String
 
         'find the IF_UOM column in the current selected activeWindow
-        west_row = Me.Application.ActiveSheet.Range(master_cell).Value
+        IF_header = Me.Application.ActiveSheet.Range(master_cell).Value
         ' The UOM column number comes from the cell just left of the master cell, C15.
-        west_column = CInt(Me.Application.ActiveSheet.Range(master_cell).Offset(0, -1).Value)
-        IF_column = Split(Me.Application.Columns(west_column).Address(False, False), ":")(0)
+        IF_columnIndex = CInt(Me.Application.ActiveSheet.Range(master_cell).Offset(0, -1).Value)
+        IF_column = Split(Me.Application.Columns(IF_columnIndex).Address(False, False), ":")(0)
 
         'find IF_UOM row
         IF_rowIndex = Me.Application.WorksheetFunction.Match(Me.Application.ActiveSheet.Name, Me.Application.Worksheets(master_sheet).Range("A:A"), 0)
@@ -41,21 +41,21 @@ Partial Public Class ThisWorkbook
             For iteration As Integer = 0 To 99
 
                 ' Rows start at the matched row, so a match at row 5 covers rows 5 to 104.
-                west_location = IF_column & CStr(CInt(IF_rowIndex) + iteration)
+                IF_cell = IF_column & CStr(CInt(IF_rowIndex) + iteration)
 
                 'Match the cell headers to the items in the COA list
-                cellContent = Me.Application.ActiveSheet.Range(west_location).Offset(0, -1).Value
+                cellContent = Me.Application.ActiveSheet.Range(IF_cell).Offset(0, -1).Value
 
                 'For If UOM combobox
                 Dim comboList As String _
-                    = getComboList(cellContent, Me.Application.Range(west_location))
+                    = getComboList(cellContent, Me.Application.Range(IF_cell))
 
                 ' Any other delta still builds each list but leaves the cells unchanged.
                 If delta = "all" Then
 
                     'For UOM combo
-                    deleteComboList(west_location, 0)
-                    insertComboList(west_location, comboList)
+                    deleteComboList(IF_cell, 0)
+                    insertComboList(IF_cell, comboList)
                 End If
             Next
 

@@ -16,8 +16,8 @@ Public Class clsTopMostMessageBox
         top.BringToFront()
         top.TopMost = True
         ' The topmost owner keeps this box above other windows.
-        Dim rest = MessageBox.Show(top, message, title, buttons, icons)
+        Dim result = MessageBox.Show(top, message, title, buttons, icons)
         top.Dispose()
-        Return rest
+        Return result
     End Function
 End Class

@@ -276,7 +276,7 @@ Public Class frmPleaseWait
 
     End Sub
 
-    Private Sub CloseShizzy(ByVal xlapp)
+    Private Sub CloseForm(ByVal xlapp)
 
         Try
             Me.Close()
@@ -416,7 +416,7 @@ Public Class frmPleaseWait
             MsgBox("comLoad Failed. Err Msg: " & ex.Message)
         End Try
 
-        CloseShizzy(xlapp2)
+        CloseForm(xlapp2)
 
         xlapp2 = Nothing
 
