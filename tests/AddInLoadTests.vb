@@ -1,4 +1,4 @@
-''' <summary>A1: the ribbon's Load through the real start, against the carried workbook.</summary>
+''' <summary>The ribbon's Load through the real start, against the carried workbook.</summary>
 Public Class AddInLoadTests
     Public Sub LoadInitializesSetupListsTogglesAndTrialGroup()
         Dim app = StartExcel()

@@ -1,7 +1,7 @@
 Imports ClosedXML.Excel
 Imports Project_Magic_Beta_2
 
-''' <summary>C4: ThisWorkbook.showDropDowns on a workbook with an "IF UOM" sheet.</summary>
+''' <summary>ThisWorkbook.showDropDowns on a workbook with an "IF UOM" sheet.</summary>
 Public Class ThisWorkbookTests
 
     Shared Function OpenUomWorkbook() As ThisWorkbook
